@@ -1,0 +1,536 @@
+Option Strict Off
+Imports System.Data.OleDb
+Imports System.IO
+Imports Utilidades
+Imports PanelTactil
+Imports ConfRegional
+
+Partial Public Class GraficosVentasEmpleados
+    ''' <summary>
+    ''' Builds the chart rows for the selected employee in memory, saves them in one Update, deletes
+    ''' this user's chart rows inside the chosen date range and then writes the caption. In month
+    ''' mode (NumMesI &gt; 0) there is one row per day; in year mode there is one row per month.
+    ''' </summary>
+    Private Sub Grabar_Grafico()
+        Dim SQL As String = ""
+        ' Clears VerGrafico on every Empleado row before anything is read, so this runs even when
+        ' a later step throws.
+        Dim NumConexion As Integer = ConexionGraficos.GrabacionBD("UPDATE Empleado SET VerGrafico=False")
+        Dim DTReader As DataTableReader
+        Dim DTGrafico As New DataTable
+        'Abre Gráfico
+        '---------------------------------------------------------
+        Dim AdaptadorGrafico As OleDbDataAdapter = _
+            New OleDbDataAdapter("SELECT * FROM Graficos_Ventas", DatGen.CadenaConexion)
+        Dim CBDGraf As OleDbCommandBuilder = New OleDbCommandBuilder(AdaptadorGrafico)
+        ' The builder's insert command is set up before Fill. Every row added below comes from
+        ' NewRow, so the Update later sends only INSERTs. GetInsertCommand(True) takes parameter
+        ' names from the column names.
+        AdaptadorGrafico.InsertCommand = CBDGraf.GetInsertCommand(True)
+        ' Rows loaded by Fill stay Unchanged, so Update does not write them again.
+        Dim Registros_Graficos As Integer = AdaptadorGrafico.Fill(DTGrafico)
+        'Valores sin empleados
+        '---------------------------------------------------------
+        If NumMesI > 0 Then
+            ' Month mode seeds a zero row for every day, so days with no data still show on the
+            ' chart. The loop stops when AddDays moves into the next month. February of a leap
+            ' year gives 29 rows.
+            Dim Dfecha As Date = New Date(NumAnyo, NumMesI, 1)
+            While Dfecha.Month = NumMesI
+                Dim ValorGraficoDia As DataRow = DTGrafico.NewRow
+                ValorGraficoDia.Item("valor") = 0
+                ' The yyyy/MM/dd text sorts in date order when compared as a string.
+                ValorGraficoDia.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                ' The series label is the month name, Chr(149) as a separator, and the year. The
+                ' previous-year rows use the same layout with NumAnyoAnt, so the two years form
+                ' separate series.
+                ValorGraficoDia.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                DTGrafico.Rows.Add(ValorGraficoDia)
+                Dfecha = Dfecha.AddDays(1)
+            End While
+        End If
+
+
+
+        'Valores con empleados
+        '------------------------------------------------
+        If MostrarEmpleados Then
+
+            Dim Pant As String = "Ventas_Pant.ini"
+            ' The second database is used only when this file exists under
+            ' Informes\configuraciones. If it is absent, the whole block is skipped without an
+            ' error.
+            If File.Exists(Application.StartupPath & "\Informes\configuraciones\" & Pant) Then
+                Dim Cnx As ConexionBD
+                Dim Cnx_Pant As OleDbConnection
+                Dim CadenaConexionConfiguracion As String = "DRIVER={Microsoft Access Driver (*.mdb)};UID=admin;DBQ=" & Application.StartupPath & _
+                    "\Informes\configuraciones\" & Pant & ";PWD=YOUR_PASSWORD"
+                Cnx_Pant = New OleDbConnection(CadenaConexionConfiguracion)
+
+                ' A connection that has just been created is always Closed, so this check always
+                ' opens it.
+                If Cnx_Pant.State = ConnectionState.Closed Then
+                    Cnx_Pant.Open()
+                End If
+
+                Cnx = New ConexionBD(Cnx_Pant)
+
+                SQL = "SELECT *  FROM Empleado "
+                If NumMesI > 0 Then
+                    ' "WHERE 0=0" lets every later clause start with AND in both modes.
+                    SQL += "WHERE 0=0"
+                Else
+                    ' Year mode also requires year(visible) to be no later than year(fecha).
+                    SQL += "WHERE year(visible)<=year(fecha)"
+                End If
+                SQL &= " AND year(fecha)=" & NumAnyo
+                SQL &= " AND codigo=" & EmpSeleccionado.codigo
+                If NumMesI > 0 Then
+                    SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+                Else
+                    SQL += " ORDER BY mes(fecha)"
+                End If
+
+                DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                While DTReader.Read
+                    Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                    ' FormatNumber rounds to DatGen.NumDecimales. With all three TriState.False
+                    ' flags it adds no leading zero, no parentheses and no thousands separator.
+                    ' For example, 1234.567 with 2 decimals becomes "1234.57" and 0.5 becomes
+                    ' ".50".
+                    ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                    If NumMesI > 0 Then
+                        Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                        ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                    Else
+                        ' In year mode the fecha field is read as a month number from 1 to 12 and
+                        ' shown as the month name. The fecha column then holds only the year.
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fecha") = NumAnyo
+                    End If
+                    DTGrafico.Rows.Add(ValorGrafico)
+                End While
+                If NumAnyoAnt > 0 Then
+                    ' Replace swaps every occurrence of the current year's digits in the query
+                    ' text for NumAnyoAnt. This runs the same filter again for the comparison
+                    ' year.
+                    SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                    DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                    While DTReader.Read
+                        Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                        ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                        If NumMesI > 0 Then
+                            Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                            ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                        Else
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fecha") = NumAnyoAnt
+                        End If
+                        DTGrafico.Rows.Add(ValorGrafico)
+                    End While
+                End If
+
+                If IncluirLiquidaciones Then
+                    SQL = "SELECT *  FROM Liquidacion "
+                    If NumMesI > 0 Then
+                        SQL += "WHERE 0=0"
+                    Else
+                        ' Year mode leaves out settlements whose total is zero.
+                        SQL += "WHERE total<>0"
+                    End If
+                    SQL &= " AND year(fecha)=" & NumAnyo
+                    SQL &= " AND cliente=" & EmpSeleccionado.codigo
+                    If NumMesI > 0 Then
+                        ' Settlements are read newest first. The other sources are read in
+                        ' ascending order.
+                        SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
+                    Else
+                        SQL += " ORDER BY mes(LIQUIDACION.FECHA) DESC"
+                    End If
+
+                    DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                    While DTReader.Read
+                        Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                        ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                        If NumMesI > 0 Then
+                            Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                            ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                        Else
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fecha") = NumAnyo
+                        End If
+                        DTGrafico.Rows.Add(ValorGrafico)
+                    End While
+                    If NumAnyoAnt > 0 Then
+                        SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                        DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                        While DTReader.Read
+                            Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                            ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                            If NumMesI > 0 Then
+                                Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                                ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                            Else
+                                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                                ValorGrafico.Item("fecha") = NumAnyoAnt
+                            End If
+                            DTGrafico.Rows.Add(ValorGrafico)
+                        End While
+                    End If
+                End If
+
+                'Liquidaciones por Arriendo
+                '-------------------------------------------
+                SQL = "SELECT * FROM Liquidacion "
+                If NumMesI > 0 Then
+                    ' Only settlements with importe > 0 count as rent settlements here. The extra
+                    ' "AND 0=0" in year mode changes nothing.
+                    SQL += "WHERE importe>0"
+                Else
+                    SQL += "WHERE importe>0 AND 0=0"
+                End If
+                SQL &= " AND year(fecha)=" & NumAnyo
+                SQL &= " AND cliente=" & EmpSeleccionado.codigo
+                If NumMesI > 0 Then
+                    SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+                Else
+                    SQL += " ORDER BY mes(fecha)"
+                End If
+
+                DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                While DTReader.Read
+                    Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                    ' Rent settlements are stored negated so they subtract on the chart. CDbl can
+                    ' parse the string back only because FormatNumber added no grouping
+                    ' separators. A total of 120.5 with 2 decimals is stored as -120.5.
+                    ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                    If NumMesI > 0 Then
+                        Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                        ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                    Else
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fecha") = NumAnyo
+                    End If
+                    DTGrafico.Rows.Add(ValorGrafico)
+                End While
+
+                If NumAnyoAnt > 0 Then
+                    SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                    DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                    While DTReader.Read
+                        Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                        ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                        If NumMesI > 0 Then
+                            Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                            ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                        Else
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fecha") = NumAnyoAnt
+                        End If
+                        DTGrafico.Rows.Add(ValorGrafico)
+                    End While
+                End If
+
+                SQL = "SELECT *  FROM  MovimientoEmpleado "
+                If NumMesI > 0 Then
+                    SQL += "WHERE 0=0"
+                Else
+                    ' Year mode keeps only movements with conceptomovimiento = 2. Month mode keeps
+                    ' every concept.
+                    SQL += "WHERE conceptomovimiento=2"
+                End If
+                SQL &= " AND year(fecha)=" & NumAnyo
+                SQL &= " AND empleado=" & EmpSeleccionado.codigo
+                If NumMesI > 0 Then
+                    SQL &= " AND mes(fecha)=" & NumMesI
+                    SQL += " ORDER BY fecha"
+                Else
+                    SQL += " ORDER BY mes(fecha)"
+                End If
+
+                DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                While DTReader.Read
+                    Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                    ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                    If NumMesI > 0 Then
+                        Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                        ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                    Else
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fecha") = NumAnyo
+                    End If
+                    DTGrafico.Rows.Add(ValorGrafico)
+                End While
+
+                If NumAnyoAnt > 0 Then
+                    SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                    DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
+                    While DTReader.Read
+                        Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                        ' The previous-year movement rows are stored negated.
+                        ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                        If NumMesI > 0 Then
+                            Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                            ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                        Else
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fecha") = NumAnyoAnt
+                        End If
+                        DTGrafico.Rows.Add(ValorGrafico)
+                    End While
+                End If
+            End If
+        End If
+
+        ' The queries from here on run against the main database whether or not the block above
+        ' ran. When MostrarEmpleados is set and the configuration file exists, each source adds
+        ' rows from both databases.
+        SQL = "SELECT *  FROM Empleado "
+        If NumMesI > 0 Then
+            SQL += "WHERE 0=0"
+        Else
+            SQL += "WHERE year(visible)<=year(fecha)"
+        End If
+        SQL &= " AND year(fecha)=" & NumAnyo
+        SQL &= " AND codigo=" & EmpSeleccionado.codigo
+        If NumMesI > 0 Then
+            SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+        Else
+            SQL += " ORDER BY mes(fecha)"
+        End If
+
+        ' ConexionBD is called on the type here, not on the Cnx instance used above, so these
+        ' reads go through its shared connection.
+        DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+        While DTReader.Read
+            Dim ValorGrafico As DataRow = DTGrafico.NewRow
+            ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+            If NumMesI > 0 Then
+                Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+            Else
+                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                ValorGrafico.Item("fecha") = NumAnyo
+            End If
+            DTGrafico.Rows.Add(ValorGrafico)
+        End While
+
+        If NumAnyoAnt > 0 Then
+            SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+            DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+            While DTReader.Read
+                Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                If NumMesI > 0 Then
+                    Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                    ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                Else
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fecha") = NumAnyoAnt
+                End If
+                DTGrafico.Rows.Add(ValorGrafico)
+            End While
+        End If
+
+        ' Settlements are added only when IncluirLiquidaciones is set. Rent settlements below are
+        ' always added.
+        If IncluirLiquidaciones Then
+            SQL = "SELECT *  FROM Liquidacion "
+            If NumMesI > 0 Then
+                SQL += "WHERE 0=0"
+            Else
+                SQL += "WHERE total<>0"
+            End If
+            SQL &= " AND year(fecha)=" & NumAnyo
+            SQL &= " AND cliente=" & EmpSeleccionado.codigo
+            If NumMesI > 0 Then
+                SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
+            Else
+                SQL += " ORDER BY mes(LIQUIDACION.FECHA) DESC"
+            End If
+
+            DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+            While DTReader.Read
+                Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                If NumMesI > 0 Then
+                    Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                    ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                Else
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fecha") = NumAnyo
+                End If
+                DTGrafico.Rows.Add(ValorGrafico)
+            End While
+
+            If NumAnyoAnt > 0 Then
+                SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+                While DTReader.Read
+                    Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                    ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+                    If NumMesI > 0 Then
+                        Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                        ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                    Else
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fecha") = NumAnyoAnt
+                    End If
+                    DTGrafico.Rows.Add(ValorGrafico)
+                End While
+            End If
+        End If
+
+        'Liquidaciones por Arriendo
+        '-------------------------------------------
+        SQL = "SELECT * FROM Liquidacion "
+        If NumMesI > 0 Then
+            SQL += "WHERE importe>0"
+        Else
+            SQL += "WHERE importe>0 AND 0=0"
+        End If
+        SQL &= " AND year(fecha)=" & NumAnyo
+        SQL &= " AND cliente=" & EmpSeleccionado.codigo
+        If NumMesI > 0 Then
+            SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+        Else
+            SQL += " ORDER BY mes(fecha)"
+        End If
+
+        DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+        While DTReader.Read
+            Dim ValorGrafico As DataRow = DTGrafico.NewRow
+            ' Same negation as the rent settlements above: importe > 0 rows are charted as
+            ' negative totals.
+            ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+            If NumMesI > 0 Then
+                Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+            Else
+                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                ValorGrafico.Item("fecha") = NumAnyo
+            End If
+            DTGrafico.Rows.Add(ValorGrafico)
+        End While
+
+        If NumAnyoAnt > 0 Then
+            SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+            DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+            While DTReader.Read
+                Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                If NumMesI > 0 Then
+                    Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                    ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                Else
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fecha") = NumAnyoAnt
+                End If
+                DTGrafico.Rows.Add(ValorGrafico)
+            End While
+        End If
+
+        SQL = "SELECT *  FROM  MovimientoEmpleado "
+        If NumMesI > 0 Then
+            SQL += "WHERE 0=0"
+        Else
+            ' Year mode keeps only movements with conceptomovimiento = 2.
+            SQL += "WHERE conceptomovimiento=2"
+        End If
+        SQL &= " AND year(fecha)=" & NumAnyo
+        SQL &= " AND empleado=" & EmpSeleccionado.codigo
+        If NumMesI > 0 Then
+            SQL &= " AND mes(fecha)=" & NumMesI
+            SQL += " ORDER BY fecha"
+        Else
+            SQL += " ORDER BY mes(fecha)"
+        End If
+
+        DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+        While DTReader.Read
+            Dim ValorGrafico As DataRow = DTGrafico.NewRow
+            ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
+            If NumMesI > 0 Then
+                Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+            Else
+                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                ValorGrafico.Item("fecha") = NumAnyo
+            End If
+            DTGrafico.Rows.Add(ValorGrafico)
+        End While
+
+        If NumAnyoAnt > 0 Then
+            SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+            DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
+            While DTReader.Read
+                Dim ValorGrafico As DataRow = DTGrafico.NewRow
+                ' As in the first block, previous-year movements are stored negated while
+                ' current-year ones are not.
+                ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                If NumMesI > 0 Then
+                    Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
+                    ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                Else
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fecha") = NumAnyoAnt
+                End If
+                DTGrafico.Rows.Add(ValorGrafico)
+            End While
+        End If
+
+        ' Nothing is written to Graficos_Ventas until this call. An exception in any query above
+        ' leaves the table as it was, apart from the VerGrafico reset.
+        Registros_Graficos = AdaptadorGrafico.Update(DTGrafico)
+
+        ' Both bounds are exclusive, so rows whose fechasel equals FechaInicio or FechaFinal are
+        ' kept. The dates are written with the current culture's short date format inside Access #
+        ' delimiters. This delete runs after the insert.
+        Dim NumConexion1 As Integer = ConexionGraficos.GrabacionBD("DELETE FROM GRAFICOS_VENTAS WHERE codigousuario=" & CodigoUsuario & _
+                                           " AND fechasel>#" & FechaInicio.ToShortDateString & "# AND fechasel<#" & FechaFinal.ToShortDateString & "#")
+
+        If NumAnyoAnt > 0 Then
+            ' With a comparison year the caption carries only the name and the first letter of the
+            ' surname. Month mode adds "month•year" and year mode adds the year. Mid returns an
+            ' empty string when apellidos is empty.
+            CadenaEmpleado = CadenaEmpleado & " (" & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & ")"
+        ElseIf NumMesI > 0 Then
+            CadenaEmpleado = CadenaEmpleado & " " & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & " (" & _
+                DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo & ")"
+        Else
+            CadenaEmpleado = CadenaEmpleado & " " & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & " (" & NumAnyo & ")"
+        End If
+        Using CnxTitulo As New OleDbConnection(DatGen.CadenaConexion)
+            ' The UPDATE has no WHERE clause, so titulo is set on every row in Graficos_Ventas,
+            ' including rows that belong to other users.
+            Using CmdTitulo As New OleDbCommand("UPDATE Graficos_Ventas SET titulo=?", CnxTitulo)
+                ' OleDb binds parameters by position, so the "?" name is not used. Passing the
+                ' caption as a parameter keeps an apostrophe in a name from breaking the
+                ' statement.
+                CmdTitulo.Parameters.AddWithValue("?", CStr(CadenaEmpleado))
+                CnxTitulo.Open()
+                CmdTitulo.ExecuteNonQuery()
+            End Using
+        End Using
+
+    End Sub
+
+
+
+End Class

@@ -1,0 +1,289 @@
+Imports Utilidades
+Imports System.IO
+Partial Public Class GraficosVentasEmpleados
+    Private Sub ComisionesTres()
+        Dim constring As String = ""
+
+        Principal.GrabacionBD(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(487))
+
+        Dim reader As DataTableReader
+        Dim dt As New DataTable
+        Dim da As New OleDb.OleDbDataAdapter(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(532), Acceso)
+        Dim cb As New OleDb.OleDbCommandBuilder(da)
+        da.InsertCommand = cb.GetInsertCommand(A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(876))
+        Dim Registros As Integer
+
+        Registros = da.Fill(dt)
+
+        If Apertura_CajaLibre Then
+            Dim rutaCC As String = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(577) 'RUTA DEL ARCHIVO
+            If System.IO.File.Exists(System.Windows.Forms.Application.StartupPath & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(592) & rutaCC) Then
+                Dim conex1 As Utilidades.ConexionBD
+                Dim Conn2 As OleDb.OleDbConnection
+                Dim constrin As String = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(607) & System.Windows.Forms.Application.StartupPath & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(592) & rutaCC & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(700)
+                Conn2 = New OleDb.OleDbConnection(constrin)
+                If Conn2.State = A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(904) Then Conn2.Open()
+                conex1 = New ConexionBD(Conn2)
+
+                constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(787) & Empleado
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(908) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+                constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1608)
+                reader = conex1.ConsultaBD_DataTableReader(constring)
+
+                Do While reader.Read()
+                    Dim dr As DataRow = dt.NewRow()
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(924) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+                    dt.Rows.Add(dr)
+                Loop
+
+                constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(787) & PerComEnvv
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(928) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+                constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1608)
+                reader = conex1.ConsultaBD_DataTableReader(constring)
+
+                Do While reader.Read()
+                    Dim dr As DataRow = dt.NewRow()
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(944) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+                    dt.Rows.Add(dr)
+                Loop
+
+                If TipoIncentivos Then
+                    constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1878) & Empleado
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(948) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(2994) & ConPeriodo
+                    constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3103)
+                    reader = conex1.ConsultaBD_DataTableReader(constring)
+                    Do While reader.Read()
+                        Dim dr As DataRow = dt.NewRow()
+                        dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                        dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                        dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+                        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(964) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+                        dt.Rows.Add(dr)
+                    Loop
+
+                    constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1878) & PerComEnvv
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(968) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(2994) & ConPeriodo
+                    constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3103)
+                    reader = conex1.ConsultaBD_DataTableReader(constring)
+                    Do While reader.Read()
+                        Dim dr As DataRow = dt.NewRow()
+                        dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                        dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                        dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+                        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(984) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+                        dt.Rows.Add(dr)
+                    Loop
+                End If
+
+                '***************************************
+                'DEVOLUCIONES
+
+                constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3279) & Empleado
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(988) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3981) & ConPeriodo
+                constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4062)
+                reader = conex1.ConsultaBD_DataTableReader(constring)
+
+                Do While reader.Read()
+                    Dim dr As DataRow = dt.NewRow()
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = (-FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1004) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+                    dt.Rows.Add(dr)
+                Loop
+
+
+                constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3279) & PerComEnvv
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1008) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3981) & ConPeriodo
+                constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4062)
+                reader = conex1.ConsultaBD_DataTableReader(constring)
+                Do While reader.Read()
+                    Dim dr As DataRow = dt.NewRow()
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = (-FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1024) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+                    dt.Rows.Add(dr)
+                Loop
+
+                '***************************************
+                'CTAS INCOBRABLES
+
+                constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4208) & Empleado
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1028) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+                constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4994)
+                reader = conex1.ConsultaBD_DataTableReader(constring)
+                Do While reader.Read()
+                    Dim dr As DataRow = dt.NewRow()
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1044) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+                    dt.Rows.Add(dr)
+                Loop
+
+                constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4208) & PerComEnvv
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1048) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+                constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4994)
+                reader = conex1.ConsultaBD_DataTableReader(constring)
+                Do While reader.Read()
+                    Dim dr As DataRow = dt.NewRow()
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                    dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+                    If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1064) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+                    dt.Rows.Add(dr)
+                Loop
+
+            End If
+        End If
+
+        '---------------------------------
+        'sin licencia
+
+        constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(787) & Empleado
+        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1068) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+        constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1608)
+
+        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        Do While reader.Read()
+            Dim dr As DataRow = dt.NewRow()
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1084) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+
+            dt.Rows.Add(dr)
+        Loop
+
+        constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(787) & PerComEnvv
+        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1088) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+        constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1608)
+
+        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        Do While reader.Read()
+            Dim dr As DataRow = dt.NewRow()
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1104) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+
+            dt.Rows.Add(dr)
+        Loop
+
+
+        If TipoIncentivos Then
+            constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1878) & Empleado
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1108) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(2994) & ConPeriodo
+            constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3103)
+
+            reader = TPVNET.ConsultaBD_DataTableReader(constring)
+            Do While reader.Read()
+                Dim dr As DataRow = dt.NewRow()
+                dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1124) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+                dt.Rows.Add(dr)
+            Loop
+
+            constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1878) & PerComEnvv
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1128) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(2994) & ConPeriodo
+            constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3103)
+
+            reader = TPVNET.ConsultaBD_DataTableReader(constring)
+            Do While reader.Read()
+                Dim dr As DataRow = dt.NewRow()
+                dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+                dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+                dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+                If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1144) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+                dt.Rows.Add(dr)
+            Loop
+        End If
+
+
+
+        '***************************************
+        'DEVOLUCIONES
+
+        constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3279) & Empleado
+        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1148) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3981) & ConPeriodo
+        constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4062)
+
+        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+
+        Do While reader.Read()
+            Dim dr As DataRow = dt.NewRow()
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = (-FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1164) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+
+            dt.Rows.Add(dr)
+        Loop
+
+        constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3279) & PerComEnvv
+        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1168) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(3981) & ConPeriodo
+        constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4062)
+
+        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+
+        Do While reader.Read()
+            Dim dr As DataRow = dt.NewRow()
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = (-FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1184) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+
+            dt.Rows.Add(dr)
+        Loop
+
+        '***************************************
+        'CTAS INCOBRABLES
+
+        constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4208) & Empleado
+        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1188) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+        constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4994)
+        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+
+        Do While reader.Read()
+            Dim dr As DataRow = dt.NewRow()
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = Empleado
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1204) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & Empleado
+            dt.Rows.Add(dr)
+        Loop
+
+        constring = A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4208) & PerComEnvv
+        If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1208) Then constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9704) & ConPeriodo
+        constring = constring & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(4994)
+        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+
+        Do While reader.Read()
+            Dim dr As DataRow = dt.NewRow()
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1760)) = FormatNumber(reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1779)), DecimalesMostrar)
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1802)) = reader(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1815))
+            dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = PerComEnvv
+            If ConPeriodo > A.c6cce473baeeae476c9cb7a06e78e132a.cd6d6f34d2c82c9c9b04e8336c1ee6609(1224) Then dr(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(1844)) = NombrePeriodo(ConPeriodo) & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5412) & PerComEnvv
+            dt.Rows.Add(dr)
+        Loop
+
+        'FIN SIN LICENCIA
+
+
+        Dim registrosBD As Integer = da.Update(dt)
+
+        Dim L2 As Integer = Principal.GrabacionBD(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5152) & NombreEmpleado & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5213) & desde.ToShortDateString & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5278) & hasta.ToShortDateString & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5343))
+        Dim REG_TPVNet2 As Integer = Principal.GrabacionBD(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5346) & NombrePerComEnvv & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9617))
+
+    End Sub
+
+End Class
