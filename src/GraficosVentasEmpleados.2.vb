@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 
 Partial Public Class GraficosVentasEmpleados
 
-	Private Sub GraficarMesProduccion()
+	Private Sub VentasGlobalesXEmpleados()
 		Dim sql As String = ""
 		' Clears the previous chart data first; otherwise the totals from the last run would stay
 		' in the table.
@@ -11,7 +11,7 @@ Partial Public Class GraficosVentasEmpleados
 		Dim dt As New DataTable
 		' Runs only after the DELETE above, so Fill reads an empty table and dt starts with no
 		' rows; every row added below is new and gets inserted by Update.
-		Dim dbadpt As New OleDbDataAdapter("SELECT NombreEmpleado,SUM(Produccion) as Total FROM TmpGraficosVentasEmpleados GROUP BY NombreEmpleado", cn)
+		Dim dbadpt As New OleDbDataAdapter("SELECT * FROM TmpGraficosVentasEmpleados", cn)
 		Dim cb As New OleDbCommandBuilder(dbadpt)
 
 		' Passing True makes the generated INSERT name its parameters after the columns. Update
@@ -28,7 +28,7 @@ Partial Public Class GraficosVentasEmpleados
 			' The archived totals are added only when the summary file exists; without it, only
 			' the current database is read.
 			If System.IO.File.Exists(Application.StartupPath & "\Datos\" & NamPrint) = True Then    'Existe el archivo
-				Dim CadenaConexionSum As String = "Data Source=" & Application.StartupPath & "\Datos\" & NamPrint & ";Jet OLEDB:Database Password=<password>"
+				Dim CadenaConexionSum As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Datos\" & NamPrint & ";Jet OLEDB:Database Password=<password>"
 				Dim cnSum As New OleDbConnection(CadenaConexionSum)
 				If cnSum.State = ConnectionState.Closed Then
 					cnSum.Open()
@@ -72,9 +72,9 @@ Partial Public Class GraficosVentasEmpleados
 				' Only expense entries with code 1 are counted.
 				sqls = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(C_GastosProp.Valor) AS Totalizador FROM C_GastosProp, T_psc AS Visitas, operarios WHERE C_GastosProp.Cod=1 AND C_GastosProp.Visita=Visitas.Cod AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
 				If cfiltro > 0 Then
-					sqls = sqls & " AND (Operarios.cat=" & cfiltro
+					sqls = sqls & " AND (Operarios.cat=" & cfiltro & ")"
 				End If
-				sqls &= ") GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
+				sqls &= " GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
 
 				Dim rtvDesp As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 				While rtvDesp.Read
@@ -140,9 +140,9 @@ Partial Public Class GraficosVentasEmpleados
 		End If
 		sql = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(C_GastosProp.Valor) AS Totalizador FROM C_GastosProp, T_psc AS Visitas, operarios WHERE C_GastosProp.Cod=1 AND C_GastosProp.Visita=Visitas.Cod AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
 		If cfiltro > 0 Then
-			sql = sql & " AND (Operarios.cat=" & cfiltro
+			sql = sql & " AND (Operarios.cat=" & cfiltro & ")"
 		End If
-		sql &= ") GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
+		sql &= " GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
 		Dim rtv_Desp As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
 		While rtv_Desp.Read
 			drg = dt.NewRow()
@@ -189,5 +189,25 @@ Partial Public Class GraficosVentasEmpleados
 	Private Shared Function TextoSQL(ByVal valor As String) As String
 		If valor Is Nothing Then valor = ""
 		Return "'" & valor.Replace("'", "''") & "'"
+	End Function
+
+	''' <summary>The name of the customer with that code; "" when there is none.</summary>
+	Private Function ObtenerNombreCliente(ByVal codigo As String) As String
+		Return ConsultarNombre("SELECT Nombre FROM Clientes WHERE Codigo=?", codigo)
+	End Function
+
+	''' <summary>The name of the staff category; "" when there is none.</summary>
+	Private Function NombreCategoria(ByVal cat As Integer) As String
+		Return ConsultarNombre("SELECT Nombre FROM Categorias WHERE Codigo=?", cat)
+	End Function
+
+	Private Shared Function ConsultarNombre(ByVal sql As String, ByVal valor As Object) As String
+		Using CnxNombre As New OleDbConnection(DatGen.CadenaConexion)
+			Using CmdNombre As New OleDbCommand(sql, CnxNombre)
+				CmdNombre.Parameters.AddWithValue("?", valor)
+				CnxNombre.Open()
+				Return Convert.ToString(CmdNombre.ExecuteScalar())
+			End Using
+		End Using
 	End Function
 End Class

@@ -11,7 +11,7 @@ Partial Public Class GraficosVentasEmpleados
     ''' this user's chart rows inside the chosen date range and then writes the caption. In month
     ''' mode (NumMesI &gt; 0) there is one row per day; in year mode there is one row per month.
     ''' </summary>
-    Private Sub Grabar_Grafico()
+    Private Sub InfEmpleados()
         Dim SQL As String = ""
         ' Clears VerGrafico on every Empleado row before anything is read, so this runs even when
         ' a later step throws.
@@ -63,8 +63,8 @@ Partial Public Class GraficosVentasEmpleados
             If File.Exists(Application.StartupPath & "\Informes\configuraciones\" & Pant) Then
                 Dim Cnx As ConexionBD
                 Dim Cnx_Pant As OleDbConnection
-                Dim CadenaConexionConfiguracion As String = "DRIVER={Microsoft Access Driver (*.mdb)};UID=admin;DBQ=" & Application.StartupPath & _
-                    "\Informes\configuraciones\" & Pant & ";PWD=YOUR_PASSWORD"
+                Dim CadenaConexionConfiguracion As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & _
+                    "\Informes\configuraciones\" & Pant & ";Jet OLEDB:Database Password=YOUR_PASSWORD"
                 Cnx_Pant = New OleDbConnection(CadenaConexionConfiguracion)
 
                 ' A connection that has just been created is always Closed, so this check always
@@ -104,9 +104,9 @@ Partial Public Class GraficosVentasEmpleados
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                         ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
                     Else
-                        ' In year mode the fecha field is read as a month number from 1 to 12 and
-                        ' shown as the month name. The fecha column then holds only the year.
-                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ' In year mode the month of the fecha field is shown as the month name. The
+                        ' fecha column then holds only the year.
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                         ValorGrafico.Item("fecha") = NumAnyo
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
@@ -125,7 +125,7 @@ Partial Public Class GraficosVentasEmpleados
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                             ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                         Else
-                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                             ValorGrafico.Item("fecha") = NumAnyoAnt
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
@@ -159,7 +159,7 @@ Partial Public Class GraficosVentasEmpleados
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                             ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
                         Else
-                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                             ValorGrafico.Item("fecha") = NumAnyo
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
@@ -175,7 +175,7 @@ Partial Public Class GraficosVentasEmpleados
                                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                                 ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                             Else
-                                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                                ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                                 ValorGrafico.Item("fecha") = NumAnyoAnt
                             End If
                             DTGrafico.Rows.Add(ValorGrafico)
@@ -213,7 +213,7 @@ Partial Public Class GraficosVentasEmpleados
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                         ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
                     Else
-                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                         ValorGrafico.Item("fecha") = NumAnyo
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
@@ -230,7 +230,7 @@ Partial Public Class GraficosVentasEmpleados
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                             ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                         Else
-                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                             ValorGrafico.Item("fecha") = NumAnyoAnt
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
@@ -263,7 +263,7 @@ Partial Public Class GraficosVentasEmpleados
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                         ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
                     Else
-                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                         ValorGrafico.Item("fecha") = NumAnyo
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
@@ -274,14 +274,13 @@ Partial Public Class GraficosVentasEmpleados
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
-                        ' The previous-year movement rows are stored negated.
-                        ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                        ValorGrafico.Item("valor") = CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
                         If NumMesI > 0 Then
                             Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                             ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                         Else
-                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                            ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                             ValorGrafico.Item("fecha") = NumAnyoAnt
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
@@ -307,8 +306,7 @@ Partial Public Class GraficosVentasEmpleados
             SQL += " ORDER BY mes(fecha)"
         End If
 
-        ' ConexionBD is called on the type here, not on the Cnx instance used above, so these
-        ' reads go through its shared connection.
+        ' ConexionBD here is the field on the main connection, not the Cnx instance used above.
         DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
         While DTReader.Read
             Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -318,7 +316,7 @@ Partial Public Class GraficosVentasEmpleados
                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                 ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
             Else
-                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                 ValorGrafico.Item("fecha") = NumAnyo
             End If
             DTGrafico.Rows.Add(ValorGrafico)
@@ -335,7 +333,7 @@ Partial Public Class GraficosVentasEmpleados
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                     ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                 Else
-                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                     ValorGrafico.Item("fecha") = NumAnyoAnt
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
@@ -368,7 +366,7 @@ Partial Public Class GraficosVentasEmpleados
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                     ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
                 Else
-                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                     ValorGrafico.Item("fecha") = NumAnyo
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
@@ -385,7 +383,7 @@ Partial Public Class GraficosVentasEmpleados
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                         ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                     Else
-                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                        ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                         ValorGrafico.Item("fecha") = NumAnyoAnt
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
@@ -420,7 +418,7 @@ Partial Public Class GraficosVentasEmpleados
                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                 ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
             Else
-                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                 ValorGrafico.Item("fecha") = NumAnyo
             End If
             DTGrafico.Rows.Add(ValorGrafico)
@@ -437,7 +435,7 @@ Partial Public Class GraficosVentasEmpleados
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                     ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                 Else
-                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                     ValorGrafico.Item("fecha") = NumAnyoAnt
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
@@ -469,7 +467,7 @@ Partial Public Class GraficosVentasEmpleados
                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                 ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
             Else
-                ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                 ValorGrafico.Item("fecha") = NumAnyo
             End If
             DTGrafico.Rows.Add(ValorGrafico)
@@ -480,15 +478,13 @@ Partial Public Class GraficosVentasEmpleados
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
-                ' As in the first block, previous-year movements are stored negated while
-                ' current-year ones are not.
-                ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
+                ValorGrafico.Item("valor") = CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
                 If NumMesI > 0 Then
                     Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                     ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
                 Else
-                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(CInt(DTReader.Item("fecha")))
+                    ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
                     ValorGrafico.Item("fecha") = NumAnyoAnt
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)

@@ -1,7 +1,7 @@
 Imports Utilidades
 Imports System.IO
 Partial Public Class GraficosVentasEmpleados
-    Private Sub ComisionesTres()
+    Private Sub VentasGlobalesXEmpleados_Comparacion()
         Dim constring As String = ""
 
         Principal.GrabacionBD(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(487))
@@ -285,5 +285,10 @@ Partial Public Class GraficosVentasEmpleados
         Dim REG_TPVNet2 As Integer = Principal.GrabacionBD(A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(5346) & NombrePerComEnvv & A.c8bc10cb5d25b7161c1a6f181b2f5607a.c2116125bdef47f9f4bdc5304693b00c1(9617))
 
     End Sub
+
+    ''' <summary>The name of period n, a month.</summary>
+    Private Function NombrePeriodo(ByVal n As Integer) As String
+        Return DatGen.NombreMes(n)
+    End Function
 
 End Class

@@ -30,6 +30,23 @@ Partial Public Class GraficosVentasEmpleados
     Private empleadoSel As Empleado
     Private fechaActualizacionVtaCotizGrafico As DateTime
     Private controlFechaActualizacionVtaCotizGraficos As Boolean
+    ' The values above under the names the pieces (.2, .3 and .4) read them by, set beside them.
+    Private conn, cn2, ConexionGraficos, ConexionBD, Principal, TPVNET As ConexionBD
+    Private cn, Acceso As OleDbConnection
+    Private decimales, DecimalesMostrar As Integer
+    Private cProdUsuario, NombreEmpleado As String
+    Private cbSelEmp, MostrarEmpleados, Apertura_CajaLibre As Boolean
+    Private cMes, NumMesI, ConPeriodo As Integer
+    Private NumAnyo, Empleado As Integer
+    Private NumAnyoAnt, PerComEnvv As Integer
+    Private EmpSeleccionado As Empleado
+    Private CodigoUsuario As Integer
+    Private cUsuar, CadenaEmpleado, NombrePerComEnvv As String
+    Private ConVentas, IncluirLiquidaciones, TipoIncentivos As Boolean
+    Private cFecha2, desde As DateTime
+    Private cFecha1, FechaFinal, hasta As DateTime
+    ' No caller passes a staff category: 0 keeps all staff.
+    Private cfiltro As Integer
     ''' <summary>
     ''' Runs two database queries synchronously on the calling thread.
     ''' </summary>
@@ -38,9 +55,22 @@ Partial Public Class GraficosVentasEmpleados
         otr_cat = False
         controlFechaActualizacionVtaCotizGraficos = False
         esMigracion = _migracion
+        cbSelEmp = esMigracion
+        MostrarEmpleados = esMigracion
+        Apertura_CajaLibre = esMigracion
         con = New ConexionBD(ConstantesProyecto.cadenaConexion)
+        conn = con
+        cn2 = con
+        ConexionGraficos = con
+        ConexionBD = con
+        Principal = con
+        TPVNET = con
         con_migracion = New ConexionBD(ConstantesProyecto.cadenaConexionMigracion)
         cad_con = ConstantesProyecto.cadenaConexion
+        cn = cad_con
+        Acceso = cad_con
+        decimales = DatGen.NumDecimales
+        DecimalesMostrar = DatGen.NumDecimales
         posEspera = _posicionEspera
         tamEspera = _tamañoEspera
         col = ConstantesProyecto.cColorear
@@ -54,6 +84,8 @@ Partial Public Class GraficosVentasEmpleados
             emp1 = If(IsDBNull(reader(GraficosTextos(17))), "", reader(GraficosTextos(17)))
             emp2 = If(IsDBNull(reader(GraficosTextos(18))), "", reader(GraficosTextos(18)))
         End If
+        cProdUsuario = emp1
+        NombreEmpleado = emp1
 
         reader = con.ConsultaBD_DataTableReader(GraficosTextos(11))
 
@@ -76,10 +108,24 @@ Partial Public Class GraficosVentasEmpleados
         grafico = New GraficosVentasEmpleados(posEspera, tamEspera, idioma_trad, esMigracion)
         Dim espera As frmEspera
         grafico.anyo1 = _anyo
+        grafico.NumAnyo = _anyo
+        grafico.Empleado = _anyo
         grafico.mes = _mes
+        grafico.cMes = _mes
+        grafico.NumMesI = _mes
+        grafico.ConPeriodo = _mes
         grafico.control_completo = List_Completo
+        grafico.ConVentas = List_Completo
+        grafico.IncluirLiquidaciones = List_Completo
+        grafico.TipoIncentivos = List_Completo
         grafico.titulo = _titulo
+        grafico.cUsuar = _titulo
+        grafico.CadenaEmpleado = _titulo
+        grafico.NombrePerComEnvv = _titulo
         grafico.empleadoSel = _empleado
+        grafico.EmpSeleccionado = _empleado
+        grafico.CodigoUsuario = _empleado.codigo
+        grafico.AsignarPeriodo()
 
         ' "Is" compares references, so only the shared empleadoTodos object selects the global
         ' chart. An equal but separate Empleado goes to InfEmpleados.
@@ -132,11 +178,27 @@ Partial Public Class GraficosVentasEmpleados
         grafico = New GraficosVentasEmpleados(posEspera, tamEspera, idioma_trad, esMigracion)
         Dim espera As frmEspera
         grafico.anyo1 = _anyo1
+        grafico.NumAnyo = _anyo1
+        grafico.Empleado = _anyo1
         grafico.anyo2 = _anyo2
+        grafico.NumAnyoAnt = _anyo2
+        grafico.PerComEnvv = _anyo2
         grafico.mes = _mes
+        grafico.cMes = _mes
+        grafico.NumMesI = _mes
+        grafico.ConPeriodo = _mes
         grafico.control_completo = List_Completo
+        grafico.ConVentas = List_Completo
+        grafico.IncluirLiquidaciones = List_Completo
+        grafico.TipoIncentivos = List_Completo
         grafico.titulo = _titulo
+        grafico.cUsuar = _titulo
+        grafico.CadenaEmpleado = _titulo
+        grafico.NombrePerComEnvv = _titulo
         grafico.empleadoSel = _emp
+        grafico.EmpSeleccionado = _emp
+        grafico.CodigoUsuario = _emp.codigo
+        grafico.AsignarPeriodo()
 
         If _emp Is VariablesGlobales.empleadoTodos Then
             t = New Thread(AddressOf grafico.VentasGlobalesXEmpleados_Comparacion)
@@ -176,6 +238,20 @@ Partial Public Class GraficosVentasEmpleados
         End Select
 
         frmRep.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Sets fechaInicio and fechaFin, and the names the pieces read them by, to the first and last
+    ''' day of the asked month of anyo1, or of that whole year when mes is 0.
+    ''' </summary>
+    Private Sub AsignarPeriodo()
+        fechaInicio = New DateTime(anyo1, Math.Max(mes, 1), 1)
+        fechaFin = If(mes > 0, fechaInicio.AddMonths(1), fechaInicio.AddYears(1)).AddDays(-1)
+        cFecha2 = fechaInicio
+        desde = fechaInicio
+        cFecha1 = fechaFin
+        FechaFinal = fechaFin
+        hasta = fechaFin
     End Sub
 
 End Class
