@@ -1,5 +1,5 @@
 Public Class Empleado
     Public codigo As Integer
-    Public nombre As String = ""
-    Public apellidos As String = ""
+    Public nombre As String
+    Public apellidos As String
 End Class
