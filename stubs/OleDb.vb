@@ -111,7 +111,6 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbDataAdapter
         ' Fill and Update open a closed connection for the call and close it after.
         Friend ReadOnly Sqlite As SqliteDataAdapter
-        Private insercion As OleDbCommand
 
         Public Sub New(ByVal sql As String, ByVal conexion As OleDbConnection)
             Sqlite = New SqliteDataAdapter(New OleDbCommand(sql, conexion).Sqlite)
@@ -121,12 +120,8 @@ Namespace Global.System.Data.OleDb
             Me.New(sql, New OleDbConnection(cadenaConexion))
         End Sub
 
-        Public Property InsertCommand As OleDbCommand
-            Get
-                Return insercion
-            End Get
+        Public WriteOnly Property InsertCommand As OleDbCommand
             Set(ByVal value As OleDbCommand)
-                insercion = value
                 Sqlite.InsertCommand = value.Sqlite
             End Set
         End Property
