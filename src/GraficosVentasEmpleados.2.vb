@@ -45,10 +45,10 @@ Partial Public Class GraficosVentasEmpleados
 				Dim rtvSum As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 				While rtvSum.Read
 					drp = dt.NewRow()
-					' Formats with decimales places, a leading zero, parentheses for negatives and
-					' digit grouping, e.g. 1234.5 with 2 decimals gives "1,234.50" and -5 gives
-					' "(5.00)".
-					drp("Produccion") = FormatNumber(rtvSum("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+					' Formats with decimales places, a leading zero, a minus sign for negatives (the
+					' number column reads no parentheses back) and digit grouping, e.g. 1234.5 with
+					' 2 decimals gives "1,234.50" and -5 gives "-5.00".
+					drp("Produccion") = FormatNumber(rtvSum("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 					drp("NombreEmpleado") = rtvSum("NomComercial")
 					drp("NombreCliente") = ObtenerNombreCliente(CStr(rtvSum("Cod_cliente")))
 					dt.Rows.Add(drp)
@@ -63,7 +63,7 @@ Partial Public Class GraficosVentasEmpleados
 					Dim rtvVen As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 					While rtvVen.Read
 						drv = dt.NewRow()
-						drv("Produccion") = FormatNumber(rtvVen("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+						drv("Produccion") = FormatNumber(rtvVen("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 						drv("NombreEmpleado") = rtvVen("NomComercial")
 						drv("NombreCliente") = ObtenerNombreCliente(CStr(rtvVen("Cod_cliente")))
 						dt.Rows.Add(drv)
@@ -99,11 +99,12 @@ Partial Public Class GraficosVentasEmpleados
 				Dim rtvCom As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 				While rtvCom.Read
 					drc = dt.NewRow()
-					drc("Produccion") = FormatNumber(rtvCom("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+					drc("Produccion") = FormatNumber(rtvCom("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 					drc("NombreEmpleado") = rtvCom("NomComercial")
 					drc("NombreCliente") = ObtenerNombreCliente(CStr(rtvCom("Cod_cliente")))
 					dt.Rows.Add(drc)
 				End While
+				cnSum.Close()
 			End If
 		End If
 		' The current database is always read. Its rows are added next to any archived rows and
@@ -116,7 +117,7 @@ Partial Public Class GraficosVentasEmpleados
 		Dim rtv As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
 		While rtv.Read
 			drp = dt.NewRow()
-			drp("Produccion") = FormatNumber(rtv("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+			drp("Produccion") = FormatNumber(rtv("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 			drp("NombreEmpleado") = rtv("NomComercial")
 			drp("NombreCliente") = ObtenerNombreCliente(CStr(rtv("Cod_cliente")))
 			dt.Rows.Add(drp)
@@ -132,7 +133,7 @@ Partial Public Class GraficosVentasEmpleados
 			Dim rtv_ven As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
 			While rtv_ven.Read
 				drv = dt.NewRow()
-				drv("Produccion") = FormatNumber(rtv_ven("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+				drv("Produccion") = FormatNumber(rtv_ven("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 				drv("NombreEmpleado") = rtv_ven("NomComercial")
 				drv("NombreCliente") = ObtenerNombreCliente(CStr(rtv_ven("Cod_cliente")))
 				dt.Rows.Add(drv)
@@ -163,7 +164,7 @@ Partial Public Class GraficosVentasEmpleados
 		Dim rtv_Com As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
 		While rtv_Com.Read
 			drc = dt.NewRow()
-			drc("Produccion") = FormatNumber(rtv_Com("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+			drc("Produccion") = FormatNumber(rtv_Com("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 			drc("NombreEmpleado") = rtv_Com("NomComercial")
 			drc("NombreCliente") = ObtenerNombreCliente(CStr(rtv_Com("Cod_cliente")))
 			dt.Rows.Add(drc)
@@ -172,8 +173,9 @@ Partial Public Class GraficosVentasEmpleados
 		' Inserts every row added to dt into the temporary table; the UPDATEs below must run after
 		' this so they reach those rows.
 		dbadpt.Update(dt)   ' Actualiza la tabla de datos
-		' There is no WHERE clause, so every row gets the same name and date range.
-		conn.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET NombreComercial=" & TextoSQL(cProdUsuario & "") & ",FechaDesde=#" & cFecha2.ToShortDateString & "#,FechaHasta=#" & cFecha1.ToShortDateString & "#")
+		' There is no WHERE clause, so every row gets the same name and date range. The dates are
+		' written month first, as Jet reads a #date# whatever the culture.
+		conn.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET NombreComercial=" & TextoSQL(cProdUsuario & "") & ",FechaDesde=#" & cFecha2.ToString("MM\/dd\/yyyy") & "#,FechaHasta=#" & cFecha1.ToString("MM\/dd\/yyyy") & "#")
 		' The category name goes into the title only when a category filter is active.
 		If cfiltro > 0 Then
 			conn.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET Titulo=" & TextoSQL(cUsuar & " - " & NombreCategoria(cfiltro) & " / " & cMes))

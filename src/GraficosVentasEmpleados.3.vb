@@ -29,6 +29,8 @@ Partial Public Class GraficosVentasEmpleados
         AdaptadorGrafico.InsertCommand = CBDGraf.GetInsertCommand(True)
         ' Rows loaded by Fill stay Unchanged, so Update does not write them again.
         Dim Registros_Graficos As Integer = AdaptadorGrafico.Fill(DTGrafico)
+        ' Every row added below is this user's.
+        DTGrafico.Columns("codigousuario").DefaultValue = CodigoUsuario
         'Valores sin empleados
         '---------------------------------------------------------
         If NumMesI > 0 Then
@@ -86,9 +88,9 @@ Partial Public Class GraficosVentasEmpleados
                 SQL &= " AND year(fecha)=" & NumAnyo
                 SQL &= " AND codigo=" & EmpSeleccionado.codigo
                 If NumMesI > 0 Then
-                    SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+                    SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
                 Else
-                    SQL += " ORDER BY mes(fecha)"
+                    SQL += " ORDER BY Month(fecha)"
                 End If
 
                 DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
@@ -112,10 +114,9 @@ Partial Public Class GraficosVentasEmpleados
                     DTGrafico.Rows.Add(ValorGrafico)
                 End While
                 If NumAnyoAnt > 0 Then
-                    ' Replace swaps every occurrence of the current year's digits in the query
-                    ' text for NumAnyoAnt. This runs the same filter again for the comparison
-                    ' year.
-                    SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                    ' Replace swaps the year filter's value for NumAnyoAnt. This runs the same
+                    ' filter again for the comparison year.
+                    SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -145,9 +146,9 @@ Partial Public Class GraficosVentasEmpleados
                     If NumMesI > 0 Then
                         ' Settlements are read newest first. The other sources are read in
                         ' ascending order.
-                        SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
+                        SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
                     Else
-                        SQL += " ORDER BY mes(LIQUIDACION.FECHA) DESC"
+                        SQL += " ORDER BY Month(LIQUIDACION.FECHA) DESC"
                     End If
 
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
@@ -165,7 +166,7 @@ Partial Public Class GraficosVentasEmpleados
                         DTGrafico.Rows.Add(ValorGrafico)
                     End While
                     If NumAnyoAnt > 0 Then
-                        SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                        SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
                         DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                         While DTReader.Read
                             Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -196,9 +197,9 @@ Partial Public Class GraficosVentasEmpleados
                 SQL &= " AND year(fecha)=" & NumAnyo
                 SQL &= " AND cliente=" & EmpSeleccionado.codigo
                 If NumMesI > 0 Then
-                    SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+                    SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
                 Else
-                    SQL += " ORDER BY mes(fecha)"
+                    SQL += " ORDER BY Month(fecha)"
                 End If
 
                 DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
@@ -220,7 +221,7 @@ Partial Public Class GraficosVentasEmpleados
                 End While
 
                 If NumAnyoAnt > 0 Then
-                    SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                    SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -248,10 +249,10 @@ Partial Public Class GraficosVentasEmpleados
                 SQL &= " AND year(fecha)=" & NumAnyo
                 SQL &= " AND empleado=" & EmpSeleccionado.codigo
                 If NumMesI > 0 Then
-                    SQL &= " AND mes(fecha)=" & NumMesI
+                    SQL &= " AND Month(fecha)=" & NumMesI
                     SQL += " ORDER BY fecha"
                 Else
-                    SQL += " ORDER BY mes(fecha)"
+                    SQL += " ORDER BY Month(fecha)"
                 End If
 
                 DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
@@ -270,7 +271,7 @@ Partial Public Class GraficosVentasEmpleados
                 End While
 
                 If NumAnyoAnt > 0 Then
-                    SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                    SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -286,6 +287,7 @@ Partial Public Class GraficosVentasEmpleados
                         DTGrafico.Rows.Add(ValorGrafico)
                     End While
                 End If
+                Cnx_Pant.Close()
             End If
         End If
 
@@ -301,9 +303,9 @@ Partial Public Class GraficosVentasEmpleados
         SQL &= " AND year(fecha)=" & NumAnyo
         SQL &= " AND codigo=" & EmpSeleccionado.codigo
         If NumMesI > 0 Then
-            SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+            SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
         Else
-            SQL += " ORDER BY mes(fecha)"
+            SQL += " ORDER BY Month(fecha)"
         End If
 
         ' ConexionBD here is the field on the main connection, not the Cnx instance used above.
@@ -323,7 +325,7 @@ Partial Public Class GraficosVentasEmpleados
         End While
 
         If NumAnyoAnt > 0 Then
-            SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+            SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -352,9 +354,9 @@ Partial Public Class GraficosVentasEmpleados
             SQL &= " AND year(fecha)=" & NumAnyo
             SQL &= " AND cliente=" & EmpSeleccionado.codigo
             If NumMesI > 0 Then
-                SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
+                SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
             Else
-                SQL += " ORDER BY mes(LIQUIDACION.FECHA) DESC"
+                SQL += " ORDER BY Month(LIQUIDACION.FECHA) DESC"
             End If
 
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
@@ -373,7 +375,7 @@ Partial Public Class GraficosVentasEmpleados
             End While
 
             If NumAnyoAnt > 0 Then
-                SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+                SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
                 DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
                 While DTReader.Read
                     Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -402,9 +404,9 @@ Partial Public Class GraficosVentasEmpleados
         SQL &= " AND year(fecha)=" & NumAnyo
         SQL &= " AND cliente=" & EmpSeleccionado.codigo
         If NumMesI > 0 Then
-            SQL &= " AND mes(fecha)=" & NumMesI & " ORDER BY fecha"
+            SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
         Else
-            SQL += " ORDER BY mes(fecha)"
+            SQL += " ORDER BY Month(fecha)"
         End If
 
         DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
@@ -425,7 +427,7 @@ Partial Public Class GraficosVentasEmpleados
         End While
 
         If NumAnyoAnt > 0 Then
-            SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+            SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -452,10 +454,10 @@ Partial Public Class GraficosVentasEmpleados
         SQL &= " AND year(fecha)=" & NumAnyo
         SQL &= " AND empleado=" & EmpSeleccionado.codigo
         If NumMesI > 0 Then
-            SQL &= " AND mes(fecha)=" & NumMesI
+            SQL &= " AND Month(fecha)=" & NumMesI
             SQL += " ORDER BY fecha"
         Else
-            SQL += " ORDER BY mes(fecha)"
+            SQL += " ORDER BY Month(fecha)"
         End If
 
         DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
@@ -474,7 +476,7 @@ Partial Public Class GraficosVentasEmpleados
         End While
 
         If NumAnyoAnt > 0 Then
-            SQL = SQL.Replace(NumAnyo, NumAnyoAnt)
+            SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
@@ -496,10 +498,10 @@ Partial Public Class GraficosVentasEmpleados
         Registros_Graficos = AdaptadorGrafico.Update(DTGrafico)
 
         ' Both bounds are exclusive, so rows whose fechasel equals FechaInicio or FechaFinal are
-        ' kept. The dates are written with the current culture's short date format inside Access #
-        ' delimiters. This delete runs after the insert.
+        ' kept. The dates are written month first inside Access # delimiters, as Jet reads them
+        ' whatever the culture. This delete runs after the insert.
         Dim NumConexion1 As Integer = ConexionGraficos.GrabacionBD("DELETE FROM GRAFICOS_VENTAS WHERE codigousuario=" & CodigoUsuario & _
-                                           " AND fechasel>#" & FechaInicio.ToShortDateString & "# AND fechasel<#" & FechaFinal.ToShortDateString & "#")
+                                           " AND fechasel>#" & FechaInicio.ToString("MM\/dd\/yyyy") & "# AND fechasel<#" & FechaFinal.ToString("MM\/dd\/yyyy") & "#")
 
         If NumAnyoAnt > 0 Then
             ' With a comparison year the caption carries only the name and the first letter of the
@@ -513,13 +515,13 @@ Partial Public Class GraficosVentasEmpleados
             CadenaEmpleado = CadenaEmpleado & " " & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & " (" & NumAnyo & ")"
         End If
         Using CnxTitulo As New OleDbConnection(DatGen.CadenaConexion)
-            ' The UPDATE has no WHERE clause, so titulo is set on every row in Graficos_Ventas,
-            ' including rows that belong to other users.
-            Using CmdTitulo As New OleDbCommand("UPDATE Graficos_Ventas SET titulo=?", CnxTitulo)
+            ' Only this user's rows take the caption; other users' rows keep theirs.
+            Using CmdTitulo As New OleDbCommand("UPDATE Graficos_Ventas SET titulo=? WHERE codigousuario=?", CnxTitulo)
                 ' OleDb binds parameters by position, so the "?" name is not used. Passing the
                 ' caption as a parameter keeps an apostrophe in a name from breaking the
                 ' statement.
                 CmdTitulo.Parameters.AddWithValue("?", CStr(CadenaEmpleado))
+                CmdTitulo.Parameters.AddWithValue("?", CodigoUsuario)
                 CnxTitulo.Open()
                 CmdTitulo.ExecuteNonQuery()
             End Using

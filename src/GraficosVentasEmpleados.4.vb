@@ -141,6 +141,7 @@ Partial Public Class GraficosVentasEmpleados
                     dt.Rows.Add(dr)
                 Loop
 
+                Conn2.Close()
             End If
         End If
 

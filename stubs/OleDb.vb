@@ -17,7 +17,7 @@ Namespace Global.System.Data.OleDb
         Private cadena As String
 
         Shared Sub New()
-            ' The Access functions that the given SQL calls.
+            ' The Jet functions that the given SQL calls: Year() and Month().
             SqliteFunction.RegisterFunction(GetType(FuncionYear))
             SqliteFunction.RegisterFunction(GetType(FuncionMes))
         End Sub
@@ -67,15 +67,24 @@ Namespace Global.System.Data.OleDb
         Friend ReadOnly Sqlite As SqliteCommand
 
         Public Sub New(ByVal sql As String, ByVal conexion As OleDbConnection)
-            ' Access writes a date as #date#, in the current culture's short date; SQLite keeps
-            ' dates as ISO text, which compares in date order.
-            sql = Regex.Replace(sql, "#([^#]*)#", Function(m) "'" & Date.Parse(m.Groups(1).Value, CultureInfo.CurrentCulture).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'")
+            ' SQLite keeps dates as ISO text, which compares in date order.
+            sql = Regex.Replace(sql, "#([^#]*)#", Function(m) "'" & FechaJet(m.Groups(1).Value).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'")
             Sqlite = New SqliteCommand(sql, conexion.Sqlite)
         End Sub
 
         Friend Sub New(ByVal comando As SqliteCommand)
             Sqlite = comando
         End Sub
+
+        ''' <summary>
+        ''' A #date# literal as Jet reads it, whatever the culture: month first, and day first only
+        ''' where month first gives no date.
+        ''' </summary>
+        Private Shared Function FechaJet(ByVal texto As String) As Date
+            Dim fecha As Date
+            If Date.TryParse(texto, CultureInfo.InvariantCulture, DateTimeStyles.None, fecha) Then Return fecha
+            Return Date.ParseExact(texto, "d/M/yyyy", CultureInfo.InvariantCulture)
+        End Function
 
         Public ReadOnly Property Parameters As New OleDbParameterCollection(Me)
 
@@ -158,8 +167,8 @@ Namespace Global.System.Data.OleDb
         End Function
     End Class
 
-    ''' <summary>mes(fecha): the month of a date kept as ISO text.</summary>
-    <SqliteFunction(Name:="mes", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    ''' <summary>Month(fecha): the month of a date kept as ISO text.</summary>
+    <SqliteFunction(Name:="Month", Arguments:=1, FuncType:=FunctionType.Scalar)>
     Friend Class FuncionMes
         Inherits SqliteFunction
 

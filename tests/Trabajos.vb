@@ -14,7 +14,7 @@ Public Class Trabajos
     End Sub
 
     Private Shared Function NuevasFilas() As String()
-        Return Base.Consultar("SELECT fechastr, fecha, valor, titulo FROM Graficos_Ventas WHERE codigousuario IS NULL AND valor<>0 ORDER BY rowid")
+        Return Base.Consultar("SELECT fechastr, fecha, valor, titulo FROM Graficos_Ventas WHERE fechasel IS NULL AND valor<>0 ORDER BY rowid")
     End Function
 
     <Fact>
@@ -23,15 +23,17 @@ Public Class Trabajos
             INSERT INTO Clientes VALUES ('C1', 'Bar Pepe'), ('C2', 'Hotel Luna');
             INSERT INTO Operarios VALUES (1, 1), (2, 2);
             INSERT INTO T_psc VALUES (10, 100, 'C1', 'Ana', 1, 3, 1234.5, 200), (11, 101, 'C2', 'Luis', 2, 3, 300, 50),
-                (12, 102, 'C1', 'Luis', 2, 4, 999, 9);
+                (12, 102, 'C1', 'Luis', 2, 4, 999, 9), (13, 103, 'C2', 'Eva', 1, 3, -40, 0);
             INSERT INTO C_GastosProp VALUES (1, 10, 25), (2, 10, 99);
             INSERT INTO DatosOperaciones VALUES (101, 1, 15), (101, 2, 77);")
 
         Dim ventana = Base.Mostrar(False, Sub(g) g.MostrarVentasXEmpleados("Ventas", VariablesGlobales.empleadoTodos, 2026, 3, True, "", "Barras"))
 
         Assert.Equal("Graficos.VentasEmpleadosBarras.rdlc", ventana.ReportViewer1.LocalReport.ReportEmbeddedResource)
-        ' Production, sales, the expense (negative) and the commission, each with its customer.
-        Assert.Equal({"Ana|Bar Pepe|-25", "Ana|Bar Pepe|200", "Ana|Bar Pepe|1234.5", "Luis|Hotel Luna|15", "Luis|Hotel Luna|50", "Luis|Hotel Luna|300"},
+        ' Production, sales, the expense (negative) and the commission, each with its customer; a
+        ' month's negative production too.
+        Assert.Equal({"Ana|Bar Pepe|-25", "Ana|Bar Pepe|200", "Ana|Bar Pepe|1234.5", "Eva|Hotel Luna|-40", "Eva|Hotel Luna|0",
+                      "Luis|Hotel Luna|15", "Luis|Hotel Luna|50", "Luis|Hotel Luna|300"},
                      Base.Consultar("SELECT NombreEmpleado, NombreCliente, Produccion FROM TmpGraficosVentasEmpleados ORDER BY NombreEmpleado, Produccion"))
         Assert.Equal({"Tienda Sol|2026-03-01|2026-03-31|Ventas - 3"},
                      Base.Consultar("SELECT DISTINCT NombreComercial, substr(FechaDesde, 1, 10), substr(FechaHasta, 1, 10), Titulo FROM TmpGraficosVentasEmpleados"))
@@ -72,8 +74,9 @@ Public Class Trabajos
         Dim titulo = "|Ventas Ana G (marzo•2026)"
         Assert.Equal({"2026/03/05|marzo•2026|100" & titulo, "2026/03/11|marzo•2026|12" & titulo, "2026/03/10|marzo•2026|30" & titulo,
                       "2026/03/11|marzo•2026|-12" & titulo, "2026/03/15|marzo•2026|8" & titulo}, NuevasFilas())
-        ' The employee's earlier rows strictly inside the month go; the others stay.
-        Assert.Equal({"en el borde", "de otro"}, Base.Consultar("SELECT fechastr FROM Graficos_Ventas WHERE codigousuario IS NOT NULL ORDER BY rowid"))
+        ' The employee's earlier rows strictly inside the month go; the others stay, and only the
+        ' employee's take the caption.
+        Assert.Equal({"en el borde" & titulo, "de otro|"}, Base.Consultar("SELECT fechastr, titulo FROM Graficos_Ventas WHERE fechasel IS NOT NULL ORDER BY rowid"))
     End Sub
 
     <Fact>
