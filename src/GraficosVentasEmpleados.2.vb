@@ -6,12 +6,12 @@ Partial Public Class GraficosVentasEmpleados
 		Dim sql As String = ""
 		' Clears the previous chart data first; otherwise the totals from the last run would stay
 		' in the table.
-		conn.GrabacionBD("DELETE FROM TmpGraficosVentasEmpleados")
+		ConexionBD.GrabacionBD("DELETE FROM TmpGraficosVentasEmpleados")
 
 		Dim dt As New DataTable
 		' Runs only after the DELETE above, so Fill reads an empty table and dt starts with no
 		' rows; every row added below is new and gets inserted by Update.
-		Dim dbadpt As New OleDbDataAdapter("SELECT * FROM TmpGraficosVentasEmpleados", cn)
+		Dim dbadpt As New OleDbDataAdapter("SELECT * FROM TmpGraficosVentasEmpleados", cad_con)
 		Dim cb As New OleDbCommandBuilder(dbadpt)
 
 		' Passing True makes the generated INSERT name its parameters after the columns. Update
@@ -23,7 +23,7 @@ Partial Public Class GraficosVentasEmpleados
 		Dim drv As DataRow
 		Dim drg As DataRow
 		Dim drc As DataRow
-		If cbSelEmp Then
+		If esMigracion Then
 			Dim NamPrint As String = "ProduccionSumas.mdb"
 			' The archived totals are added only when the summary file exists; without it, only
 			' the current database is read.
@@ -35,7 +35,7 @@ Partial Public Class GraficosVentasEmpleados
 				End If
 				Dim conSum As New Utilidades.ConexionBD(cnSum)
 
-				Dim sqls As String = "SELECT Componentes.Cod_cliente, Componentes.NomComercial, Sum(Componentes.Produccion) as Totalizador FROM T_psc AS Componentes, operarios WHERE Componentes.Operario=Operarios.cod AND Componentes.Mes=" & cMes
+				Dim sqls As String = "SELECT Componentes.Cod_cliente, Componentes.NomComercial, Sum(Componentes.Produccion) as Totalizador FROM T_psc AS Componentes, operarios WHERE Componentes.Operario=Operarios.cod AND Componentes.Mes=" & mes
 				' A category of 0 or less means all staff; a positive value keeps only operators
 				' of that category.
 				If cfiltro > 0 Then
@@ -45,16 +45,16 @@ Partial Public Class GraficosVentasEmpleados
 				Dim rtvSum As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 				While rtvSum.Read
 					drp = dt.NewRow()
-					' Formats with decimales places, a leading zero, a minus sign for negatives (the
+					' Formats with NumDecimales places, a leading zero, a minus sign for negatives (the
 					' number column reads no parentheses back) and digit grouping, e.g. 1234.5 with
 					' 2 decimals gives "1,234.50" and -5 gives "-5.00".
-					drp("Produccion") = FormatNumber(rtvSum("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
+					drp("Produccion") = FormatNumber(rtvSum("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 					drp("NombreEmpleado") = rtvSum("NomComercial")
 					drp("NombreCliente") = ObtenerNombreCliente(CStr(rtvSum("Cod_cliente")))
 					dt.Rows.Add(drp)
 				End While
-				If ConVentas Then
-					sqls = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(Visitas.IVENTAS) AS Totalizador FROM T_psc AS Visitas, operarios WHERE Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
+				If control_completo Then
+					sqls = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(Visitas.IVENTAS) AS Totalizador FROM T_psc AS Visitas, operarios WHERE Visitas.Operario=Operarios.cod AND Visitas.Mes=" & mes
 					If cfiltro > 0 Then
 						sqls = sqls & " AND Operarios.cat = " & cfiltro
 					End If
@@ -63,14 +63,14 @@ Partial Public Class GraficosVentasEmpleados
 					Dim rtvVen As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 					While rtvVen.Read
 						drv = dt.NewRow()
-						drv("Produccion") = FormatNumber(rtvVen("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
+						drv("Produccion") = FormatNumber(rtvVen("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 						drv("NombreEmpleado") = rtvVen("NomComercial")
 						drv("NombreCliente") = ObtenerNombreCliente(CStr(rtvVen("Cod_cliente")))
 						dt.Rows.Add(drv)
 					End While
 				End If
 				' Only expense entries with code 1 are counted.
-				sqls = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(C_GastosProp.Valor) AS Totalizador FROM C_GastosProp, T_psc AS Visitas, operarios WHERE C_GastosProp.Cod=1 AND C_GastosProp.Visita=Visitas.Cod AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
+				sqls = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(C_GastosProp.Valor) AS Totalizador FROM C_GastosProp, T_psc AS Visitas, operarios WHERE C_GastosProp.Cod=1 AND C_GastosProp.Visita=Visitas.Cod AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & mes
 				If cfiltro > 0 Then
 					sqls = sqls & " AND (Operarios.cat=" & cfiltro & ")"
 				End If
@@ -81,7 +81,7 @@ Partial Public Class GraficosVentasEmpleados
 					drg = dt.NewRow()
 					' Expenses are stored negative so that summing Produccion per employee
 					' subtracts them from production and sales.
-					drg("Produccion") = -FormatNumber(rtvDesp("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+					drg("Produccion") = -FormatNumber(rtvDesp("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
 					drg("NombreEmpleado") = rtvDesp("NomComercial")
 					drg("NombreCliente") = ObtenerNombreCliente(CStr(rtvDesp("Cod_cliente")))
 					dt.Rows.Add(drg)
@@ -89,7 +89,7 @@ Partial Public Class GraficosVentasEmpleados
 
 				' Only operation rows with CPg_MTot=1 are counted as commission.
 				sqls = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, SUM(CDS.Valor) as Totalizador FROM T_psc AS Visitas, DatosOperaciones as CDS, operarios " & _
-				"WHERE Visitas.Nro=CDS.Visita and CPg_MTot=1 AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
+				"WHERE Visitas.Nro=CDS.Visita and CPg_MTot=1 AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & mes
 
 				If cfiltro > 0 Then
 					sqls = sqls & " AND Operarios.cat=" & cfiltro
@@ -99,7 +99,7 @@ Partial Public Class GraficosVentasEmpleados
 				Dim rtvCom As DataTableReader = conSum.ConsultaBD_DataTableReader(sqls)
 				While rtvCom.Read
 					drc = dt.NewRow()
-					drc("Produccion") = FormatNumber(rtvCom("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
+					drc("Produccion") = FormatNumber(rtvCom("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 					drc("NombreEmpleado") = rtvCom("NomComercial")
 					drc("NombreCliente") = ObtenerNombreCliente(CStr(rtvCom("Cod_cliente")))
 					dt.Rows.Add(drc)
@@ -109,62 +109,62 @@ Partial Public Class GraficosVentasEmpleados
 		End If
 		' The current database is always read. Its rows are added next to any archived rows and
 		' never merged, so one customer can appear several times.
-		sql = "SELECT Componentes.Cod_cliente, Componentes.NomComercial, Sum(Componentes.Produccion) as Totalizador FROM T_psc AS Componentes, operarios WHERE Componentes.Operario=Operarios.cod AND Componentes.Mes=" & cMes
+		sql = "SELECT Componentes.Cod_cliente, Componentes.NomComercial, Sum(Componentes.Produccion) as Totalizador FROM T_psc AS Componentes, operarios WHERE Componentes.Operario=Operarios.cod AND Componentes.Mes=" & mes
 		If cfiltro > 0 Then
 			sql = sql & " AND Operarios.cat=" & cfiltro
 		End If
 		sql &= " GROUP BY Componentes.Cod_cliente, Componentes.NomComercial"
-		Dim rtv As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
+		Dim rtv As DataTableReader = ConexionBD.ConsultaBD_DataTableReader(sql)
 		While rtv.Read
 			drp = dt.NewRow()
-			drp("Produccion") = FormatNumber(rtv("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
+			drp("Produccion") = FormatNumber(rtv("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 			drp("NombreEmpleado") = rtv("NomComercial")
 			drp("NombreCliente") = ObtenerNombreCliente(CStr(rtv("Cod_cliente")))
 			dt.Rows.Add(drp)
 		End While
 
-		' Sales totals are added only when ConVentas is set.
-		If ConVentas Then
-			sql = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(Visitas.IVENTAS) AS Totalizador FROM T_psc AS Visitas, operarios WHERE Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
+		' Sales totals are added only when control_completo is set.
+		If control_completo Then
+			sql = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(Visitas.IVENTAS) AS Totalizador FROM T_psc AS Visitas, operarios WHERE Visitas.Operario=Operarios.cod AND Visitas.Mes=" & mes
 			If cfiltro > 0 Then
 				sql = sql & " AND Operarios.cat = " & cfiltro
 			End If
 			sql &= " GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
-			Dim rtv_ven As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
+			Dim rtv_ven As DataTableReader = ConexionBD.ConsultaBD_DataTableReader(sql)
 			While rtv_ven.Read
 				drv = dt.NewRow()
-				drv("Produccion") = FormatNumber(rtv_ven("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
+				drv("Produccion") = FormatNumber(rtv_ven("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 				drv("NombreEmpleado") = rtv_ven("NomComercial")
 				drv("NombreCliente") = ObtenerNombreCliente(CStr(rtv_ven("Cod_cliente")))
 				dt.Rows.Add(drv)
 			End While
 		End If
-		sql = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(C_GastosProp.Valor) AS Totalizador FROM C_GastosProp, T_psc AS Visitas, operarios WHERE C_GastosProp.Cod=1 AND C_GastosProp.Visita=Visitas.Cod AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
+		sql = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, Sum(C_GastosProp.Valor) AS Totalizador FROM C_GastosProp, T_psc AS Visitas, operarios WHERE C_GastosProp.Cod=1 AND C_GastosProp.Visita=Visitas.Cod AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & mes
 		If cfiltro > 0 Then
 			sql = sql & " AND (Operarios.cat=" & cfiltro & ")"
 		End If
 		sql &= " GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
-		Dim rtv_Desp As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
+		Dim rtv_Desp As DataTableReader = ConexionBD.ConsultaBD_DataTableReader(sql)
 		While rtv_Desp.Read
 			drg = dt.NewRow()
-			drg("Produccion") = -FormatNumber(rtv_Desp("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
+			drg("Produccion") = -FormatNumber(rtv_Desp("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.True)
 			drg("NombreEmpleado") = rtv_Desp("NomComercial")
 			drg("NombreCliente") = ObtenerNombreCliente(CStr(rtv_Desp("Cod_cliente")))
 			dt.Rows.Add(drg)
 		End While
 
 		sql = "SELECT Visitas.Cod_cliente, Visitas.NomComercial, SUM(CDS.Valor) as Totalizador FROM T_psc AS Visitas, DatosOperaciones as CDS, operarios " & _
-		"WHERE Visitas.Nro=CDS.Visita and CPg_MTot=1 AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & cMes
+		"WHERE Visitas.Nro=CDS.Visita and CPg_MTot=1 AND Visitas.Operario=Operarios.cod AND Visitas.Mes=" & mes
 
 		If cfiltro > 0 Then
 			sql = sql & " AND Operarios.cat=" & cfiltro
 		End If
 		sql &= " GROUP BY Visitas.Cod_cliente, Visitas.NomComercial"
 
-		Dim rtv_Com As DataTableReader = cn2.ConsultaBD_DataTableReader(sql)
+		Dim rtv_Com As DataTableReader = ConexionBD.ConsultaBD_DataTableReader(sql)
 		While rtv_Com.Read
 			drc = dt.NewRow()
-			drc("Produccion") = FormatNumber(rtv_Com("Totalizador"), decimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
+			drc("Produccion") = FormatNumber(rtv_Com("Totalizador"), NumDecimales, Microsoft.VisualBasic.TriState.True, Microsoft.VisualBasic.TriState.False, Microsoft.VisualBasic.TriState.True)
 			drc("NombreEmpleado") = rtv_Com("NomComercial")
 			drc("NombreCliente") = ObtenerNombreCliente(CStr(rtv_Com("Cod_cliente")))
 			dt.Rows.Add(drc)
@@ -175,12 +175,12 @@ Partial Public Class GraficosVentasEmpleados
 		dbadpt.Update(dt)   ' Actualiza la tabla de datos
 		' There is no WHERE clause, so every row gets the same name and date range. The dates are
 		' written month first, as Jet reads a #date# whatever the culture.
-		conn.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET NombreComercial=" & TextoSQL(cProdUsuario & "") & ",FechaDesde=#" & cFecha2.ToString("MM\/dd\/yyyy") & "#,FechaHasta=#" & cFecha1.ToString("MM\/dd\/yyyy") & "#")
+		ConexionBD.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET NombreComercial=" & TextoSQL(emp1 & "") & ",FechaDesde=#" & fechaInicio.ToString("MM\/dd\/yyyy") & "#,FechaHasta=#" & fechaFin.ToString("MM\/dd\/yyyy") & "#")
 		' The category name goes into the title only when a category filter is active.
 		If cfiltro > 0 Then
-			conn.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET Titulo=" & TextoSQL(cUsuar & " - " & NombreCategoria(cfiltro) & " / " & cMes))
+			ConexionBD.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET Titulo=" & TextoSQL(titulo & " - " & NombreCategoria(cfiltro) & " / " & mes))
 		Else
-			conn.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET Titulo=" & TextoSQL(cUsuar & " - " & cMes))
+			ConexionBD.GrabacionBD("UPDATE TmpGraficosVentasEmpleados SET Titulo=" & TextoSQL(titulo & " - " & mes))
 		End If
 	End Sub
 

@@ -9,13 +9,13 @@ Partial Public Class GraficosVentasEmpleados
     ''' <summary>
     ''' Builds the chart rows for the selected employee in memory, saves them in one Update, deletes
     ''' this user's chart rows inside the chosen date range and then writes the caption. In month
-    ''' mode (NumMesI &gt; 0) there is one row per day; in year mode there is one row per month.
+    ''' mode (mes &gt; 0) there is one row per day; in year mode there is one row per month.
     ''' </summary>
     Private Sub InfEmpleados()
         Dim SQL As String = ""
         ' Clears VerGrafico on every Empleado row before anything is read, so this runs even when
         ' a later step throws.
-        Dim NumConexion As Integer = ConexionGraficos.GrabacionBD("UPDATE Empleado SET VerGrafico=False")
+        Dim NumConexion As Integer = ConexionBD.GrabacionBD("UPDATE Empleado SET VerGrafico=False")
         Dim DTReader As DataTableReader
         Dim DTGrafico As New DataTable
         'Abre Gráfico
@@ -33,20 +33,20 @@ Partial Public Class GraficosVentasEmpleados
         DTGrafico.Columns("codigousuario").DefaultValue = CodigoUsuario
         'Valores sin empleados
         '---------------------------------------------------------
-        If NumMesI > 0 Then
+        If mes > 0 Then
             ' Month mode seeds a zero row for every day, so days with no data still show on the
             ' chart. The loop stops when AddDays moves into the next month. February of a leap
             ' year gives 29 rows.
-            Dim Dfecha As Date = New Date(NumAnyo, NumMesI, 1)
-            While Dfecha.Month = NumMesI
+            Dim Dfecha As Date = New Date(anyo1, mes, 1)
+            While Dfecha.Month = mes
                 Dim ValorGraficoDia As DataRow = DTGrafico.NewRow
                 ValorGraficoDia.Item("valor") = 0
                 ' The yyyy/MM/dd text sorts in date order when compared as a string.
                 ValorGraficoDia.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
                 ' The series label is the month name, Chr(149) as a separator, and the year. The
-                ' previous-year rows use the same layout with NumAnyoAnt, so the two years form
+                ' previous-year rows use the same layout with anyo2, so the two years form
                 ' separate series.
-                ValorGraficoDia.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                ValorGraficoDia.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
                 DTGrafico.Rows.Add(ValorGraficoDia)
                 Dfecha = Dfecha.AddDays(1)
             End While
@@ -56,7 +56,7 @@ Partial Public Class GraficosVentasEmpleados
 
         'Valores con empleados
         '------------------------------------------------
-        If MostrarEmpleados Then
+        If esMigracion Then
 
             Dim Pant As String = "Ventas_Pant.ini"
             ' The second database is used only when this file exists under
@@ -78,17 +78,17 @@ Partial Public Class GraficosVentasEmpleados
                 Cnx = New ConexionBD(Cnx_Pant)
 
                 SQL = "SELECT *  FROM Empleado "
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     ' "WHERE 0=0" lets every later clause start with AND in both modes.
                     SQL += "WHERE 0=0"
                 Else
                     ' Year mode also requires year(visible) to be no later than year(fecha).
                     SQL += "WHERE year(visible)<=year(fecha)"
                 End If
-                SQL &= " AND year(fecha)=" & NumAnyo
-                SQL &= " AND codigo=" & EmpSeleccionado.codigo
-                If NumMesI > 0 Then
-                    SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
+                SQL &= " AND year(fecha)=" & anyo1
+                SQL &= " AND codigo=" & empleadoSel.codigo
+                If mes > 0 Then
+                    SQL &= " AND Month(fecha)=" & mes & " ORDER BY fecha"
                 Else
                     SQL += " ORDER BY Month(fecha)"
                 End If
@@ -101,52 +101,52 @@ Partial Public Class GraficosVentasEmpleados
                     ' For example, 1234.567 with 2 decimals becomes "1234.57" and 0.5 becomes
                     ' ".50".
                     ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                    If NumMesI > 0 Then
+                    If mes > 0 Then
                         Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
                     Else
                         ' In year mode the month of the fecha field is shown as the month name. The
                         ' fecha column then holds only the year.
                         ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                        ValorGrafico.Item("fecha") = NumAnyo
+                        ValorGrafico.Item("fecha") = anyo1
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
                 End While
-                If NumAnyoAnt > 0 Then
-                    ' Replace swaps the year filter's value for NumAnyoAnt. This runs the same
+                If anyo2 > 0 Then
+                    ' Replace swaps the year filter's value for anyo2. This runs the same
                     ' filter again for the comparison year.
-                    SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+                    SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
                         ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                        If NumMesI > 0 Then
+                        If mes > 0 Then
                             Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                         Else
                             ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                            ValorGrafico.Item("fecha") = NumAnyoAnt
+                            ValorGrafico.Item("fecha") = anyo2
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
                     End While
                 End If
 
-                If IncluirLiquidaciones Then
+                If control_completo Then
                     SQL = "SELECT *  FROM Liquidacion "
-                    If NumMesI > 0 Then
+                    If mes > 0 Then
                         SQL += "WHERE 0=0"
                     Else
                         ' Year mode leaves out settlements whose total is zero.
                         SQL += "WHERE total<>0"
                     End If
-                    SQL &= " AND year(fecha)=" & NumAnyo
-                    SQL &= " AND cliente=" & EmpSeleccionado.codigo
-                    If NumMesI > 0 Then
+                    SQL &= " AND year(fecha)=" & anyo1
+                    SQL &= " AND cliente=" & empleadoSel.codigo
+                    If mes > 0 Then
                         ' Settlements are read newest first. The other sources are read in
                         ' ascending order.
-                        SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
+                        SQL &= " AND Month(fecha)=" & mes & " ORDER BY LIQUIDACION.FECHA DESC"
                     Else
                         SQL += " ORDER BY Month(LIQUIDACION.FECHA) DESC"
                     End If
@@ -155,29 +155,29 @@ Partial Public Class GraficosVentasEmpleados
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
                         ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                        If NumMesI > 0 Then
+                        If mes > 0 Then
                             Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
                         Else
                             ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                            ValorGrafico.Item("fecha") = NumAnyo
+                            ValorGrafico.Item("fecha") = anyo1
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
                     End While
-                    If NumAnyoAnt > 0 Then
-                        SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+                    If anyo2 > 0 Then
+                        SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
                         DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                         While DTReader.Read
                             Dim ValorGrafico As DataRow = DTGrafico.NewRow
                             ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                            If NumMesI > 0 Then
+                            If mes > 0 Then
                                 Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                                ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                             Else
                                 ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                                ValorGrafico.Item("fecha") = NumAnyoAnt
+                                ValorGrafico.Item("fecha") = anyo2
                             End If
                             DTGrafico.Rows.Add(ValorGrafico)
                         End While
@@ -187,17 +187,17 @@ Partial Public Class GraficosVentasEmpleados
                 'Liquidaciones por Arriendo
                 '-------------------------------------------
                 SQL = "SELECT * FROM Liquidacion "
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     ' Only settlements with importe > 0 count as rent settlements here. The extra
                     ' "AND 0=0" in year mode changes nothing.
                     SQL += "WHERE importe>0"
                 Else
                     SQL += "WHERE importe>0 AND 0=0"
                 End If
-                SQL &= " AND year(fecha)=" & NumAnyo
-                SQL &= " AND cliente=" & EmpSeleccionado.codigo
-                If NumMesI > 0 Then
-                    SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
+                SQL &= " AND year(fecha)=" & anyo1
+                SQL &= " AND cliente=" & empleadoSel.codigo
+                If mes > 0 Then
+                    SQL &= " AND Month(fecha)=" & mes & " ORDER BY fecha"
                 Else
                     SQL += " ORDER BY Month(fecha)"
                 End If
@@ -209,47 +209,47 @@ Partial Public Class GraficosVentasEmpleados
                     ' parse the string back only because FormatNumber added no grouping
                     ' separators. A total of 120.5 with 2 decimals is stored as -120.5.
                     ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
-                    If NumMesI > 0 Then
+                    If mes > 0 Then
                         Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
                     Else
                         ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                        ValorGrafico.Item("fecha") = NumAnyo
+                        ValorGrafico.Item("fecha") = anyo1
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
                 End While
 
-                If NumAnyoAnt > 0 Then
-                    SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+                If anyo2 > 0 Then
+                    SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
                         ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
-                        If NumMesI > 0 Then
+                        If mes > 0 Then
                             Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                         Else
                             ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                            ValorGrafico.Item("fecha") = NumAnyoAnt
+                            ValorGrafico.Item("fecha") = anyo2
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
                     End While
                 End If
 
                 SQL = "SELECT *  FROM  MovimientoEmpleado "
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     SQL += "WHERE 0=0"
                 Else
                     ' Year mode keeps only movements with conceptomovimiento = 2. Month mode keeps
                     ' every concept.
                     SQL += "WHERE conceptomovimiento=2"
                 End If
-                SQL &= " AND year(fecha)=" & NumAnyo
-                SQL &= " AND empleado=" & EmpSeleccionado.codigo
-                If NumMesI > 0 Then
-                    SQL &= " AND Month(fecha)=" & NumMesI
+                SQL &= " AND year(fecha)=" & anyo1
+                SQL &= " AND empleado=" & empleadoSel.codigo
+                If mes > 0 Then
+                    SQL &= " AND Month(fecha)=" & mes
                     SQL += " ORDER BY fecha"
                 Else
                     SQL += " ORDER BY Month(fecha)"
@@ -259,30 +259,30 @@ Partial Public Class GraficosVentasEmpleados
                 While DTReader.Read
                     Dim ValorGrafico As DataRow = DTGrafico.NewRow
                     ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                    If NumMesI > 0 Then
+                    If mes > 0 Then
                         Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
                     Else
                         ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                        ValorGrafico.Item("fecha") = NumAnyo
+                        ValorGrafico.Item("fecha") = anyo1
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
                 End While
 
-                If NumAnyoAnt > 0 Then
-                    SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+                If anyo2 > 0 Then
+                    SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
                     DTReader = Cnx.ConsultaBD_DataTableReader(SQL)
                     While DTReader.Read
                         Dim ValorGrafico As DataRow = DTGrafico.NewRow
                         ValorGrafico.Item("valor") = CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
-                        If NumMesI > 0 Then
+                        If mes > 0 Then
                             Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                             ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                            ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                            ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                         Else
                             ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                            ValorGrafico.Item("fecha") = NumAnyoAnt
+                            ValorGrafico.Item("fecha") = anyo2
                         End If
                         DTGrafico.Rows.Add(ValorGrafico)
                     End While
@@ -292,18 +292,18 @@ Partial Public Class GraficosVentasEmpleados
         End If
 
         ' The queries from here on run against the main database whether or not the block above
-        ' ran. When MostrarEmpleados is set and the configuration file exists, each source adds
+        ' ran. When esMigracion is set and the configuration file exists, each source adds
         ' rows from both databases.
         SQL = "SELECT *  FROM Empleado "
-        If NumMesI > 0 Then
+        If mes > 0 Then
             SQL += "WHERE 0=0"
         Else
             SQL += "WHERE year(visible)<=year(fecha)"
         End If
-        SQL &= " AND year(fecha)=" & NumAnyo
-        SQL &= " AND codigo=" & EmpSeleccionado.codigo
-        If NumMesI > 0 Then
-            SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
+        SQL &= " AND year(fecha)=" & anyo1
+        SQL &= " AND codigo=" & empleadoSel.codigo
+        If mes > 0 Then
+            SQL &= " AND Month(fecha)=" & mes & " ORDER BY fecha"
         Else
             SQL += " ORDER BY Month(fecha)"
         End If
@@ -313,48 +313,48 @@ Partial Public Class GraficosVentasEmpleados
         While DTReader.Read
             Dim ValorGrafico As DataRow = DTGrafico.NewRow
             ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-            If NumMesI > 0 Then
+            If mes > 0 Then
                 Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
             Else
                 ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                ValorGrafico.Item("fecha") = NumAnyo
+                ValorGrafico.Item("fecha") = anyo1
             End If
             DTGrafico.Rows.Add(ValorGrafico)
         End While
 
-        If NumAnyoAnt > 0 Then
-            SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+        If anyo2 > 0 Then
+            SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
                 ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                 Else
                     ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                    ValorGrafico.Item("fecha") = NumAnyoAnt
+                    ValorGrafico.Item("fecha") = anyo2
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
             End While
         End If
 
-        ' Settlements are added only when IncluirLiquidaciones is set. Rent settlements below are
+        ' Settlements are added only when control_completo is set. Rent settlements below are
         ' always added.
-        If IncluirLiquidaciones Then
+        If control_completo Then
             SQL = "SELECT *  FROM Liquidacion "
-            If NumMesI > 0 Then
+            If mes > 0 Then
                 SQL += "WHERE 0=0"
             Else
                 SQL += "WHERE total<>0"
             End If
-            SQL &= " AND year(fecha)=" & NumAnyo
-            SQL &= " AND cliente=" & EmpSeleccionado.codigo
-            If NumMesI > 0 Then
-                SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY LIQUIDACION.FECHA DESC"
+            SQL &= " AND year(fecha)=" & anyo1
+            SQL &= " AND cliente=" & empleadoSel.codigo
+            If mes > 0 Then
+                SQL &= " AND Month(fecha)=" & mes & " ORDER BY LIQUIDACION.FECHA DESC"
             Else
                 SQL += " ORDER BY Month(LIQUIDACION.FECHA) DESC"
             End If
@@ -363,30 +363,30 @@ Partial Public Class GraficosVentasEmpleados
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
                 ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
                 Else
                     ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                    ValorGrafico.Item("fecha") = NumAnyo
+                    ValorGrafico.Item("fecha") = anyo1
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
             End While
 
-            If NumAnyoAnt > 0 Then
-                SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+            If anyo2 > 0 Then
+                SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
                 DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
                 While DTReader.Read
                     Dim ValorGrafico As DataRow = DTGrafico.NewRow
                     ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-                    If NumMesI > 0 Then
+                    If mes > 0 Then
                         Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                         ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                        ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                        ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                     Else
                         ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                        ValorGrafico.Item("fecha") = NumAnyoAnt
+                        ValorGrafico.Item("fecha") = anyo2
                     End If
                     DTGrafico.Rows.Add(ValorGrafico)
                 End While
@@ -396,15 +396,15 @@ Partial Public Class GraficosVentasEmpleados
         'Liquidaciones por Arriendo
         '-------------------------------------------
         SQL = "SELECT * FROM Liquidacion "
-        If NumMesI > 0 Then
+        If mes > 0 Then
             SQL += "WHERE importe>0"
         Else
             SQL += "WHERE importe>0 AND 0=0"
         End If
-        SQL &= " AND year(fecha)=" & NumAnyo
-        SQL &= " AND cliente=" & EmpSeleccionado.codigo
-        If NumMesI > 0 Then
-            SQL &= " AND Month(fecha)=" & NumMesI & " ORDER BY fecha"
+        SQL &= " AND year(fecha)=" & anyo1
+        SQL &= " AND cliente=" & empleadoSel.codigo
+        If mes > 0 Then
+            SQL &= " AND Month(fecha)=" & mes & " ORDER BY fecha"
         Else
             SQL += " ORDER BY Month(fecha)"
         End If
@@ -415,46 +415,46 @@ Partial Public Class GraficosVentasEmpleados
             ' Same negation as the rent settlements above: importe > 0 rows are charted as
             ' negative totals.
             ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
-            If NumMesI > 0 Then
+            If mes > 0 Then
                 Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
             Else
                 ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                ValorGrafico.Item("fecha") = NumAnyo
+                ValorGrafico.Item("fecha") = anyo1
             End If
             DTGrafico.Rows.Add(ValorGrafico)
         End While
 
-        If NumAnyoAnt > 0 Then
-            SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+        If anyo2 > 0 Then
+            SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
                 ValorGrafico.Item("valor") = -CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                 Else
                     ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                    ValorGrafico.Item("fecha") = NumAnyoAnt
+                    ValorGrafico.Item("fecha") = anyo2
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
             End While
         End If
 
         SQL = "SELECT *  FROM  MovimientoEmpleado "
-        If NumMesI > 0 Then
+        If mes > 0 Then
             SQL += "WHERE 0=0"
         Else
             ' Year mode keeps only movements with conceptomovimiento = 2.
             SQL += "WHERE conceptomovimiento=2"
         End If
-        SQL &= " AND year(fecha)=" & NumAnyo
-        SQL &= " AND empleado=" & EmpSeleccionado.codigo
-        If NumMesI > 0 Then
-            SQL &= " AND Month(fecha)=" & NumMesI
+        SQL &= " AND year(fecha)=" & anyo1
+        SQL &= " AND empleado=" & empleadoSel.codigo
+        If mes > 0 Then
+            SQL &= " AND Month(fecha)=" & mes
             SQL += " ORDER BY fecha"
         Else
             SQL += " ORDER BY Month(fecha)"
@@ -464,30 +464,30 @@ Partial Public Class GraficosVentasEmpleados
         While DTReader.Read
             Dim ValorGrafico As DataRow = DTGrafico.NewRow
             ValorGrafico.Item("valor") = FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False)
-            If NumMesI > 0 Then
+            If mes > 0 Then
                 Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                 ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo
+                ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo1
             Else
                 ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                ValorGrafico.Item("fecha") = NumAnyo
+                ValorGrafico.Item("fecha") = anyo1
             End If
             DTGrafico.Rows.Add(ValorGrafico)
         End While
 
-        If NumAnyoAnt > 0 Then
-            SQL = SQL.Replace("year(fecha)=" & NumAnyo, "year(fecha)=" & NumAnyoAnt)
+        If anyo2 > 0 Then
+            SQL = SQL.Replace("year(fecha)=" & anyo1, "year(fecha)=" & anyo2)
             DTReader = ConexionBD.ConsultaBD_DataTableReader(SQL)
             While DTReader.Read
                 Dim ValorGrafico As DataRow = DTGrafico.NewRow
                 ValorGrafico.Item("valor") = CDbl(FormatNumber(DTReader.Item("total"), DatGen.NumDecimales, TriState.False, TriState.False, TriState.False))
-                If NumMesI > 0 Then
+                If mes > 0 Then
                     Dim Dfecha As Date = CDate(DTReader.Item("fecha"))
                     ValorGrafico.Item("fechastr") = Format(Dfecha, "yyyy/MM/dd")
-                    ValorGrafico.Item("fecha") = DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyoAnt
+                    ValorGrafico.Item("fecha") = DatGen.NombreMes(mes) & Chr(149) & anyo2
                 Else
                     ValorGrafico.Item("fechastr") = DatGen.NombreMes(Month(DTReader.Item("fecha")))
-                    ValorGrafico.Item("fecha") = NumAnyoAnt
+                    ValorGrafico.Item("fecha") = anyo2
                 End If
                 DTGrafico.Rows.Add(ValorGrafico)
             End While
@@ -497,22 +497,22 @@ Partial Public Class GraficosVentasEmpleados
         ' leaves the table as it was, apart from the VerGrafico reset.
         Registros_Graficos = AdaptadorGrafico.Update(DTGrafico)
 
-        ' Both bounds are exclusive, so rows whose fechasel equals FechaInicio or FechaFinal are
+        ' Both bounds are exclusive, so rows whose fechasel equals fechaInicio or fechaFin are
         ' kept. The dates are written month first inside Access # delimiters, as Jet reads them
         ' whatever the culture. This delete runs after the insert.
-        Dim NumConexion1 As Integer = ConexionGraficos.GrabacionBD("DELETE FROM GRAFICOS_VENTAS WHERE codigousuario=" & CodigoUsuario & _
-                                           " AND fechasel>#" & FechaInicio.ToString("MM\/dd\/yyyy") & "# AND fechasel<#" & FechaFinal.ToString("MM\/dd\/yyyy") & "#")
+        Dim NumConexion1 As Integer = ConexionBD.GrabacionBD("DELETE FROM GRAFICOS_VENTAS WHERE codigousuario=" & CodigoUsuario & _
+                                           " AND fechasel>#" & fechaInicio.ToString("MM\/dd\/yyyy") & "# AND fechasel<#" & fechaFin.ToString("MM\/dd\/yyyy") & "#")
 
-        If NumAnyoAnt > 0 Then
+        If anyo2 > 0 Then
             ' With a comparison year the caption carries only the name and the first letter of the
             ' surname. Month mode adds "month•year" and year mode adds the year. Mid returns an
             ' empty string when apellidos is empty.
-            CadenaEmpleado = CadenaEmpleado & " (" & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & ")"
-        ElseIf NumMesI > 0 Then
-            CadenaEmpleado = CadenaEmpleado & " " & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & " (" & _
-                DatGen.NombreMes(NumMesI) & Chr(149) & NumAnyo & ")"
+            titulo = titulo & " (" & empleadoSel.nombre & " " & Mid(empleadoSel.apellidos, 1, 1) & ")"
+        ElseIf mes > 0 Then
+            titulo = titulo & " " & empleadoSel.nombre & " " & Mid(empleadoSel.apellidos, 1, 1) & " (" & _
+                DatGen.NombreMes(mes) & Chr(149) & anyo1 & ")"
         Else
-            CadenaEmpleado = CadenaEmpleado & " " & EmpSeleccionado.nombre & " " & Mid(EmpSeleccionado.apellidos, 1, 1) & " (" & NumAnyo & ")"
+            titulo = titulo & " " & empleadoSel.nombre & " " & Mid(empleadoSel.apellidos, 1, 1) & " (" & anyo1 & ")"
         End If
         Using CnxTitulo As New OleDbConnection(DatGen.CadenaConexion)
             ' Only this user's rows take the caption; other users' rows keep theirs.
@@ -520,7 +520,7 @@ Partial Public Class GraficosVentasEmpleados
                 ' OleDb binds parameters by position, so the "?" name is not used. Passing the
                 ' caption as a parameter keeps an apostrophe in a name from breaking the
                 ' statement.
-                CmdTitulo.Parameters.AddWithValue("?", CStr(CadenaEmpleado))
+                CmdTitulo.Parameters.AddWithValue("?", CStr(titulo))
                 CmdTitulo.Parameters.AddWithValue("?", CodigoUsuario)
                 CnxTitulo.Open()
                 CmdTitulo.ExecuteNonQuery()

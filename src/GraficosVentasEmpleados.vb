@@ -8,7 +8,7 @@ Partial Public Class GraficosVentasEmpleados
     Private emp2 As String = ""
 
     Private control_completo As Boolean
-    Private con As ConexionBD
+    Private ConexionBD As ConexionBD
     Private con_migracion As ConexionBD
     Private esMigracion As Boolean
     Private cad_con As OleDbConnection
@@ -30,21 +30,10 @@ Partial Public Class GraficosVentasEmpleados
     Private empleadoSel As Empleado
     Private fechaActualizacionVtaCotizGrafico As DateTime
     Private controlFechaActualizacionVtaCotizGraficos As Boolean
-    ' The values above under the names the pieces (.2, .3 and .4) read them by, set beside them.
-    Private conn, cn2, ConexionGraficos, ConexionBD, Principal, TPVNET As ConexionBD
-    Private cn, Acceso As OleDbConnection
-    Private decimales, DecimalesMostrar As Integer
-    Private cProdUsuario, NombreEmpleado As String
-    Private cbSelEmp, MostrarEmpleados, Apertura_CajaLibre As Boolean
-    Private cMes, NumMesI, ConPeriodo As Integer
-    Private NumAnyo, Empleado As Integer
-    Private NumAnyoAnt, PerComEnvv As Integer
-    Private EmpSeleccionado As Empleado
+    ' The main database's connection, under the program's name too.
+    Private TPVNET As ConexionBD
+    ' The user whose chart rows these are: the chosen employee.
     Private CodigoUsuario As Integer
-    Private cUsuar, CadenaEmpleado, NombrePerComEnvv As String
-    Private ConVentas, IncluirLiquidaciones, TipoIncentivos As Boolean
-    Private cFecha2, desde As DateTime
-    Private cFecha1, FechaFinal, hasta As DateTime
     ' No caller passes a staff category: 0 keeps all staff.
     Private cfiltro As Integer
     ''' <summary>
@@ -55,22 +44,10 @@ Partial Public Class GraficosVentasEmpleados
         otr_cat = False
         controlFechaActualizacionVtaCotizGraficos = False
         esMigracion = _migracion
-        cbSelEmp = esMigracion
-        MostrarEmpleados = esMigracion
-        Apertura_CajaLibre = esMigracion
-        con = New ConexionBD(ConstantesProyecto.cadenaConexion)
-        conn = con
-        cn2 = con
-        ConexionGraficos = con
-        ConexionBD = con
-        Principal = con
-        TPVNET = con
+        ConexionBD = New ConexionBD(ConstantesProyecto.cadenaConexion)
+        TPVNET = ConexionBD
         con_migracion = New ConexionBD(ConstantesProyecto.cadenaConexionMigracion)
         cad_con = ConstantesProyecto.cadenaConexion
-        cn = cad_con
-        Acceso = cad_con
-        decimales = DatGen.NumDecimales
-        DecimalesMostrar = DatGen.NumDecimales
         posEspera = _posicionEspera
         tamEspera = _tamañoEspera
         col = ConstantesProyecto.cColorear
@@ -78,16 +55,14 @@ Partial Public Class GraficosVentasEmpleados
         idioma_trad = _idiomaTrad
 
         Dim reader As DataTableReader
-        reader = con.ConsultaBD_DataTableReader(GraficosTextos(0))
+        reader = ConexionBD.ConsultaBD_DataTableReader(GraficosTextos(0))
         ' With no row returned, emp1 and emp2 stay empty strings. DBNull columns also become "".
         If reader.Read Then
             emp1 = If(IsDBNull(reader(GraficosTextos(17))), "", reader(GraficosTextos(17)))
             emp2 = If(IsDBNull(reader(GraficosTextos(18))), "", reader(GraficosTextos(18)))
         End If
-        cProdUsuario = emp1
-        NombreEmpleado = emp1
 
-        reader = con.ConsultaBD_DataTableReader(GraficosTextos(11))
+        reader = ConexionBD.ConsultaBD_DataTableReader(GraficosTextos(11))
 
         If reader.Read Then
             If IsDBNull(reader(GraficosTextos(14))) = False Then
@@ -108,22 +83,10 @@ Partial Public Class GraficosVentasEmpleados
         grafico = New GraficosVentasEmpleados(posEspera, tamEspera, idioma_trad, esMigracion)
         Dim espera As frmEspera
         grafico.anyo1 = _anyo
-        grafico.NumAnyo = _anyo
-        grafico.Empleado = _anyo
         grafico.mes = _mes
-        grafico.cMes = _mes
-        grafico.NumMesI = _mes
-        grafico.ConPeriodo = _mes
         grafico.control_completo = List_Completo
-        grafico.ConVentas = List_Completo
-        grafico.IncluirLiquidaciones = List_Completo
-        grafico.TipoIncentivos = List_Completo
         grafico.titulo = _titulo
-        grafico.cUsuar = _titulo
-        grafico.CadenaEmpleado = _titulo
-        grafico.NombrePerComEnvv = _titulo
         grafico.empleadoSel = _empleado
-        grafico.EmpSeleccionado = _empleado
         grafico.CodigoUsuario = _empleado.codigo
         grafico.AsignarPeriodo()
 
@@ -178,25 +141,11 @@ Partial Public Class GraficosVentasEmpleados
         grafico = New GraficosVentasEmpleados(posEspera, tamEspera, idioma_trad, esMigracion)
         Dim espera As frmEspera
         grafico.anyo1 = _anyo1
-        grafico.NumAnyo = _anyo1
-        grafico.Empleado = _anyo1
         grafico.anyo2 = _anyo2
-        grafico.NumAnyoAnt = _anyo2
-        grafico.PerComEnvv = _anyo2
         grafico.mes = _mes
-        grafico.cMes = _mes
-        grafico.NumMesI = _mes
-        grafico.ConPeriodo = _mes
         grafico.control_completo = List_Completo
-        grafico.ConVentas = List_Completo
-        grafico.IncluirLiquidaciones = List_Completo
-        grafico.TipoIncentivos = List_Completo
         grafico.titulo = _titulo
-        grafico.cUsuar = _titulo
-        grafico.CadenaEmpleado = _titulo
-        grafico.NombrePerComEnvv = _titulo
         grafico.empleadoSel = _emp
-        grafico.EmpSeleccionado = _emp
         grafico.CodigoUsuario = _emp.codigo
         grafico.AsignarPeriodo()
 
@@ -241,17 +190,12 @@ Partial Public Class GraficosVentasEmpleados
     End Sub
 
     ''' <summary>
-    ''' Sets fechaInicio and fechaFin, and the names the pieces read them by, to the first and last
-    ''' day of the asked month of anyo1, or of that whole year when mes is 0.
+    ''' Sets fechaInicio and fechaFin to the first and last day of the asked month of anyo1, or of
+    ''' that whole year when mes is 0.
     ''' </summary>
     Private Sub AsignarPeriodo()
         fechaInicio = New DateTime(anyo1, Math.Max(mes, 1), 1)
         fechaFin = If(mes > 0, fechaInicio.AddMonths(1), fechaInicio.AddYears(1)).AddDays(-1)
-        cFecha2 = fechaInicio
-        desde = fechaInicio
-        cFecha1 = fechaFin
-        FechaFinal = fechaFin
-        hasta = fechaFin
     End Sub
 
 End Class

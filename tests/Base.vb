@@ -6,7 +6,7 @@ Imports Mono.Data.Sqlite
 ''' them (under Application.StartupPath), and the host's side of a chart call.
 ''' </summary>
 Module Base
-    Public Const Principal As String = "Datos/Graficos.mdb"
+    Public Const Tienda As String = "Datos/Graficos.mdb"
     Public Const Sumas As String = "Datos/ProduccionSumas.mdb"
     Public Const Pantalla As String = "Informes/configuraciones/Ventas_Pant.ini"
 
@@ -29,7 +29,7 @@ Module Base
     ''' <summary>The rows of the main database's query, each as its values joined by "|".</summary>
     Public Function Consultar(ByVal sql As String) As String()
         Dim filas As New List(Of String)
-        Using conexion As New SqliteConnection("Data Source=" & Archivo(Principal))
+        Using conexion As New SqliteConnection("Data Source=" & Archivo(Tienda))
             conexion.Open()
             Using lector = New SqliteCommand(sql, conexion).ExecuteReader()
                 While lector.Read()

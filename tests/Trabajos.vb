@@ -19,7 +19,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub J1_TodosLosEmpleadosUnMes()
-        Base.Crear(Base.Principal, Configuracion & "
+        Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Clientes VALUES ('C1', 'Bar Pepe'), ('C2', 'Hotel Luna');
             INSERT INTO Operarios VALUES (1, 1), (2, 2);
             INSERT INTO T_psc VALUES (10, 100, 'C1', 'Ana', 1, 3, 1234.5, 200), (11, 101, 'C2', 'Luis', 2, 3, 300, 50),
@@ -41,7 +41,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub J1_ConMigracionSumaElArchivoYSinListaCompletaDejaLasVentas()
-        Base.Crear(Base.Principal, Configuracion & "
+        Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Clientes VALUES ('C1', 'Bar Pepe'), ('C2', 'Hotel Luna');
             INSERT INTO Operarios VALUES (1, 1);
             INSERT INTO T_psc VALUES (10, 100, 'C1', 'Ana', 1, 3, 1234.5, 200);")
@@ -58,7 +58,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub J2_UnEmpleadoUnMes()
-        Base.Crear(Base.Principal, Configuracion & "
+        Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1), (7, '2026-04-05', '2020-01-01', 55, 1),
                 (8, '2026-03-05', '2020-01-01', 999, 1);
             INSERT INTO Liquidacion VALUES (7, '2026-03-10', 30, 0), (7, '2026-03-11', 12, 5);
@@ -81,7 +81,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub J2_UnEmpleadoUnAnyoSinListaCompleta()
-        Base.Crear(Base.Principal, Configuracion & "
+        Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1), (7, '2026-06-02', '2026-01-01', 5, 1),
                 (7, '2026-05-01', '2027-01-01', 77, 1);
             INSERT INTO Liquidacion VALUES (7, '2026-03-10', 30, 0), (7, '2026-03-11', 12, 5);
@@ -96,7 +96,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub J2_ConMigracionSumaVentasPant()
-        Base.Crear(Base.Principal, Configuracion & "INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1);")
+        Base.Crear(Base.Tienda, Configuracion & "INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1);")
         Base.Crear(Base.Pantalla, "INSERT INTO Empleado VALUES (7, '2026-03-06', '2020-01-01', 11, 1);")
 
         Base.Mostrar(True, Sub(g) g.MostrarVentasXEmpleados("Ventas", ana, 2026, 3, False, "", "Barras"))
@@ -107,7 +107,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub J3_UnEmpleadoDosAnyos()
-        Base.Crear(Base.Principal, Configuracion & "
+        Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1), (7, '2025-03-07', '2020-01-01', 70, 1);
             INSERT INTO Liquidacion VALUES (7, '2025-03-11', 12, 5);
             INSERT INTO MovimientoEmpleado VALUES (7, '2026-03-15', 8, 2), (7, '2025-03-15', 6, 2);")
@@ -124,7 +124,7 @@ Public Class Trabajos
     <Fact>
     Public Sub J4_TodosLosEmpleadosDosAnyosSeDetieneEnLosTextosOcultos()
         ' The worker's exception ends the program, so the example makes the call in its own process.
-        Base.Crear(Base.Principal, Configuracion)
+        Base.Crear(Base.Tienda, Configuracion)
         Dim inicio As New ProcessStartInfo("mono", "Ejemplo.exe Barras 2026 3 --anyo2 2025") With {
             .WorkingDirectory = Application.StartupPath, .UseShellExecute = False, .RedirectStandardError = True}
 
@@ -140,7 +140,7 @@ Public Class Trabajos
 
     <Fact>
     Public Sub FormatoDesconocidoNoEligeInforme()
-        Base.Crear(Base.Principal)
+        Base.Crear(Base.Tienda)
 
         Dim ventana = Base.Mostrar(False, Sub(g) g.MostrarVentasXEmpleados("Ventas", VariablesGlobales.empleadoTodos, 2026, 3, True, "", "Tarta"))
 
