@@ -24,11 +24,11 @@ Partial Public Class GraficosVentasEmpleados
 		Dim drg As DataRow
 		Dim drc As DataRow
 		If esMigracion Then
-			Dim NamPrint As String = "ProduccionSumas.mdb"
+			Dim ArchivoSumas As String = "ProduccionSumas.mdb"
 			' The archived totals are added only when the summary file exists; without it, only
 			' the current database is read.
-			If System.IO.File.Exists(Application.StartupPath & "\Datos\" & NamPrint) = True Then    'Existe el archivo
-				Dim CadenaConexionSum As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Datos\" & NamPrint & ";Jet OLEDB:Database Password=<password>"
+			If System.IO.File.Exists(Application.StartupPath & "\Datos\" & ArchivoSumas) = True Then    'Existe el archivo
+				Dim CadenaConexionSum As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Datos\" & ArchivoSumas & ";Jet OLEDB:Database Password=<password>"
 				Dim cnSum As New OleDbConnection(CadenaConexionSum)
 				If cnSum.State = ConnectionState.Closed Then
 					cnSum.Open()

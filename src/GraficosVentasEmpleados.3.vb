@@ -15,7 +15,7 @@ Partial Public Class GraficosVentasEmpleados
         Dim SQL As String = ""
         ' Clears VerGrafico on every Empleado row before anything is read, so this runs even when
         ' a later step throws.
-        Dim NumConexion As Integer = ConexionBD.GrabacionBD("UPDATE Empleado SET VerGrafico=False")
+        Dim FilasVerGrafico As Integer = ConexionBD.GrabacionBD("UPDATE Empleado SET VerGrafico=False")
         Dim DTReader As DataTableReader
         Dim DTGrafico As New DataTable
         'Abre Gráfico
@@ -500,7 +500,7 @@ Partial Public Class GraficosVentasEmpleados
         ' Both bounds are exclusive, so rows whose fechasel equals fechaInicio or fechaFin are
         ' kept. The dates are written month first inside Access # delimiters, as Jet reads them
         ' whatever the culture. This delete runs after the insert.
-        Dim NumConexion1 As Integer = ConexionBD.GrabacionBD("DELETE FROM GRAFICOS_VENTAS WHERE codigousuario=" & CodigoUsuario & _
+        Dim FilasBorradas As Integer = ConexionBD.GrabacionBD("DELETE FROM GRAFICOS_VENTAS WHERE codigousuario=" & CodigoUsuario & _
                                            " AND fechasel>#" & fechaInicio.ToString("MM\/dd\/yyyy") & "# AND fechasel<#" & fechaFin.ToString("MM\/dd\/yyyy") & "#")
 
         If anyo2 > 0 Then

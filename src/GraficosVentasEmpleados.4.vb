@@ -2,7 +2,7 @@ Imports Utilidades
 Imports System.IO
 Partial Public Class GraficosVentasEmpleados
     Private Sub VentasGlobalesXEmpleados_Comparacion()
-        Dim constring As String = ""
+        Dim sql As String = ""
 
         ConexionBD.GrabacionBD(A.Textos.Texto(487))
 
@@ -25,10 +25,10 @@ Partial Public Class GraficosVentasEmpleados
                 If Conn2.State = A.Numeros.Numero(904) Then Conn2.Open()
                 conex1 = New ConexionBD(Conn2)
 
-                constring = A.Textos.Texto(787) & anyo1
-                If mes > A.Numeros.Numero(908) Then constring = constring & A.Textos.Texto(9704) & mes
-                constring = constring & A.Textos.Texto(1608)
-                reader = conex1.ConsultaBD_DataTableReader(constring)
+                sql = A.Textos.Texto(787) & anyo1
+                If mes > A.Numeros.Numero(908) Then sql = sql & A.Textos.Texto(9704) & mes
+                sql = sql & A.Textos.Texto(1608)
+                reader = conex1.ConsultaBD_DataTableReader(sql)
 
                 Do While reader.Read()
                     Dim dr As DataRow = dt.NewRow()
@@ -39,10 +39,10 @@ Partial Public Class GraficosVentasEmpleados
                     dt.Rows.Add(dr)
                 Loop
 
-                constring = A.Textos.Texto(787) & anyo2
-                If mes > A.Numeros.Numero(928) Then constring = constring & A.Textos.Texto(9704) & mes
-                constring = constring & A.Textos.Texto(1608)
-                reader = conex1.ConsultaBD_DataTableReader(constring)
+                sql = A.Textos.Texto(787) & anyo2
+                If mes > A.Numeros.Numero(928) Then sql = sql & A.Textos.Texto(9704) & mes
+                sql = sql & A.Textos.Texto(1608)
+                reader = conex1.ConsultaBD_DataTableReader(sql)
 
                 Do While reader.Read()
                     Dim dr As DataRow = dt.NewRow()
@@ -54,10 +54,10 @@ Partial Public Class GraficosVentasEmpleados
                 Loop
 
                 If control_completo Then
-                    constring = A.Textos.Texto(1878) & anyo1
-                    If mes > A.Numeros.Numero(948) Then constring = constring & A.Textos.Texto(2994) & mes
-                    constring = constring & A.Textos.Texto(3103)
-                    reader = conex1.ConsultaBD_DataTableReader(constring)
+                    sql = A.Textos.Texto(1878) & anyo1
+                    If mes > A.Numeros.Numero(948) Then sql = sql & A.Textos.Texto(2994) & mes
+                    sql = sql & A.Textos.Texto(3103)
+                    reader = conex1.ConsultaBD_DataTableReader(sql)
                     Do While reader.Read()
                         Dim dr As DataRow = dt.NewRow()
                         dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -67,10 +67,10 @@ Partial Public Class GraficosVentasEmpleados
                         dt.Rows.Add(dr)
                     Loop
 
-                    constring = A.Textos.Texto(1878) & anyo2
-                    If mes > A.Numeros.Numero(968) Then constring = constring & A.Textos.Texto(2994) & mes
-                    constring = constring & A.Textos.Texto(3103)
-                    reader = conex1.ConsultaBD_DataTableReader(constring)
+                    sql = A.Textos.Texto(1878) & anyo2
+                    If mes > A.Numeros.Numero(968) Then sql = sql & A.Textos.Texto(2994) & mes
+                    sql = sql & A.Textos.Texto(3103)
+                    reader = conex1.ConsultaBD_DataTableReader(sql)
                     Do While reader.Read()
                         Dim dr As DataRow = dt.NewRow()
                         dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -84,10 +84,10 @@ Partial Public Class GraficosVentasEmpleados
                 '***************************************
                 'DEVOLUCIONES
 
-                constring = A.Textos.Texto(3279) & anyo1
-                If mes > A.Numeros.Numero(988) Then constring = constring & A.Textos.Texto(3981) & mes
-                constring = constring & A.Textos.Texto(4062)
-                reader = conex1.ConsultaBD_DataTableReader(constring)
+                sql = A.Textos.Texto(3279) & anyo1
+                If mes > A.Numeros.Numero(988) Then sql = sql & A.Textos.Texto(3981) & mes
+                sql = sql & A.Textos.Texto(4062)
+                reader = conex1.ConsultaBD_DataTableReader(sql)
 
                 Do While reader.Read()
                     Dim dr As DataRow = dt.NewRow()
@@ -99,10 +99,10 @@ Partial Public Class GraficosVentasEmpleados
                 Loop
 
 
-                constring = A.Textos.Texto(3279) & anyo2
-                If mes > A.Numeros.Numero(1008) Then constring = constring & A.Textos.Texto(3981) & mes
-                constring = constring & A.Textos.Texto(4062)
-                reader = conex1.ConsultaBD_DataTableReader(constring)
+                sql = A.Textos.Texto(3279) & anyo2
+                If mes > A.Numeros.Numero(1008) Then sql = sql & A.Textos.Texto(3981) & mes
+                sql = sql & A.Textos.Texto(4062)
+                reader = conex1.ConsultaBD_DataTableReader(sql)
                 Do While reader.Read()
                     Dim dr As DataRow = dt.NewRow()
                     dr(A.Textos.Texto(1760)) = (-FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales))
@@ -115,10 +115,10 @@ Partial Public Class GraficosVentasEmpleados
                 '***************************************
                 'CTAS INCOBRABLES
 
-                constring = A.Textos.Texto(4208) & anyo1
-                If mes > A.Numeros.Numero(1028) Then constring = constring & A.Textos.Texto(9704) & mes
-                constring = constring & A.Textos.Texto(4994)
-                reader = conex1.ConsultaBD_DataTableReader(constring)
+                sql = A.Textos.Texto(4208) & anyo1
+                If mes > A.Numeros.Numero(1028) Then sql = sql & A.Textos.Texto(9704) & mes
+                sql = sql & A.Textos.Texto(4994)
+                reader = conex1.ConsultaBD_DataTableReader(sql)
                 Do While reader.Read()
                     Dim dr As DataRow = dt.NewRow()
                     dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -128,10 +128,10 @@ Partial Public Class GraficosVentasEmpleados
                     dt.Rows.Add(dr)
                 Loop
 
-                constring = A.Textos.Texto(4208) & anyo2
-                If mes > A.Numeros.Numero(1048) Then constring = constring & A.Textos.Texto(9704) & mes
-                constring = constring & A.Textos.Texto(4994)
-                reader = conex1.ConsultaBD_DataTableReader(constring)
+                sql = A.Textos.Texto(4208) & anyo2
+                If mes > A.Numeros.Numero(1048) Then sql = sql & A.Textos.Texto(9704) & mes
+                sql = sql & A.Textos.Texto(4994)
+                reader = conex1.ConsultaBD_DataTableReader(sql)
                 Do While reader.Read()
                     Dim dr As DataRow = dt.NewRow()
                     dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -148,11 +148,11 @@ Partial Public Class GraficosVentasEmpleados
         '---------------------------------
         'sin licencia
 
-        constring = A.Textos.Texto(787) & anyo1
-        If mes > A.Numeros.Numero(1068) Then constring = constring & A.Textos.Texto(9704) & mes
-        constring = constring & A.Textos.Texto(1608)
+        sql = A.Textos.Texto(787) & anyo1
+        If mes > A.Numeros.Numero(1068) Then sql = sql & A.Textos.Texto(9704) & mes
+        sql = sql & A.Textos.Texto(1608)
 
-        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        reader = TPVNET.ConsultaBD_DataTableReader(sql)
         Do While reader.Read()
             Dim dr As DataRow = dt.NewRow()
             dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -163,11 +163,11 @@ Partial Public Class GraficosVentasEmpleados
             dt.Rows.Add(dr)
         Loop
 
-        constring = A.Textos.Texto(787) & anyo2
-        If mes > A.Numeros.Numero(1088) Then constring = constring & A.Textos.Texto(9704) & mes
-        constring = constring & A.Textos.Texto(1608)
+        sql = A.Textos.Texto(787) & anyo2
+        If mes > A.Numeros.Numero(1088) Then sql = sql & A.Textos.Texto(9704) & mes
+        sql = sql & A.Textos.Texto(1608)
 
-        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        reader = TPVNET.ConsultaBD_DataTableReader(sql)
         Do While reader.Read()
             Dim dr As DataRow = dt.NewRow()
             dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -180,11 +180,11 @@ Partial Public Class GraficosVentasEmpleados
 
 
         If control_completo Then
-            constring = A.Textos.Texto(1878) & anyo1
-            If mes > A.Numeros.Numero(1108) Then constring = constring & A.Textos.Texto(2994) & mes
-            constring = constring & A.Textos.Texto(3103)
+            sql = A.Textos.Texto(1878) & anyo1
+            If mes > A.Numeros.Numero(1108) Then sql = sql & A.Textos.Texto(2994) & mes
+            sql = sql & A.Textos.Texto(3103)
 
-            reader = TPVNET.ConsultaBD_DataTableReader(constring)
+            reader = TPVNET.ConsultaBD_DataTableReader(sql)
             Do While reader.Read()
                 Dim dr As DataRow = dt.NewRow()
                 dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -194,11 +194,11 @@ Partial Public Class GraficosVentasEmpleados
                 dt.Rows.Add(dr)
             Loop
 
-            constring = A.Textos.Texto(1878) & anyo2
-            If mes > A.Numeros.Numero(1128) Then constring = constring & A.Textos.Texto(2994) & mes
-            constring = constring & A.Textos.Texto(3103)
+            sql = A.Textos.Texto(1878) & anyo2
+            If mes > A.Numeros.Numero(1128) Then sql = sql & A.Textos.Texto(2994) & mes
+            sql = sql & A.Textos.Texto(3103)
 
-            reader = TPVNET.ConsultaBD_DataTableReader(constring)
+            reader = TPVNET.ConsultaBD_DataTableReader(sql)
             Do While reader.Read()
                 Dim dr As DataRow = dt.NewRow()
                 dr(A.Textos.Texto(1760)) = FormatNumber(reader(A.Textos.Texto(1779)), NumDecimales)
@@ -214,11 +214,11 @@ Partial Public Class GraficosVentasEmpleados
         '***************************************
         'DEVOLUCIONES
 
-        constring = A.Textos.Texto(3279) & anyo1
-        If mes > A.Numeros.Numero(1148) Then constring = constring & A.Textos.Texto(3981) & mes
-        constring = constring & A.Textos.Texto(4062)
+        sql = A.Textos.Texto(3279) & anyo1
+        If mes > A.Numeros.Numero(1148) Then sql = sql & A.Textos.Texto(3981) & mes
+        sql = sql & A.Textos.Texto(4062)
 
-        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        reader = TPVNET.ConsultaBD_DataTableReader(sql)
 
         Do While reader.Read()
             Dim dr As DataRow = dt.NewRow()
@@ -230,11 +230,11 @@ Partial Public Class GraficosVentasEmpleados
             dt.Rows.Add(dr)
         Loop
 
-        constring = A.Textos.Texto(3279) & anyo2
-        If mes > A.Numeros.Numero(1168) Then constring = constring & A.Textos.Texto(3981) & mes
-        constring = constring & A.Textos.Texto(4062)
+        sql = A.Textos.Texto(3279) & anyo2
+        If mes > A.Numeros.Numero(1168) Then sql = sql & A.Textos.Texto(3981) & mes
+        sql = sql & A.Textos.Texto(4062)
 
-        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        reader = TPVNET.ConsultaBD_DataTableReader(sql)
 
         Do While reader.Read()
             Dim dr As DataRow = dt.NewRow()
@@ -249,10 +249,10 @@ Partial Public Class GraficosVentasEmpleados
         '***************************************
         'CTAS INCOBRABLES
 
-        constring = A.Textos.Texto(4208) & anyo1
-        If mes > A.Numeros.Numero(1188) Then constring = constring & A.Textos.Texto(9704) & mes
-        constring = constring & A.Textos.Texto(4994)
-        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        sql = A.Textos.Texto(4208) & anyo1
+        If mes > A.Numeros.Numero(1188) Then sql = sql & A.Textos.Texto(9704) & mes
+        sql = sql & A.Textos.Texto(4994)
+        reader = TPVNET.ConsultaBD_DataTableReader(sql)
 
         Do While reader.Read()
             Dim dr As DataRow = dt.NewRow()
@@ -263,10 +263,10 @@ Partial Public Class GraficosVentasEmpleados
             dt.Rows.Add(dr)
         Loop
 
-        constring = A.Textos.Texto(4208) & anyo2
-        If mes > A.Numeros.Numero(1208) Then constring = constring & A.Textos.Texto(9704) & mes
-        constring = constring & A.Textos.Texto(4994)
-        reader = TPVNET.ConsultaBD_DataTableReader(constring)
+        sql = A.Textos.Texto(4208) & anyo2
+        If mes > A.Numeros.Numero(1208) Then sql = sql & A.Textos.Texto(9704) & mes
+        sql = sql & A.Textos.Texto(4994)
+        reader = TPVNET.ConsultaBD_DataTableReader(sql)
 
         Do While reader.Read()
             Dim dr As DataRow = dt.NewRow()
@@ -282,7 +282,7 @@ Partial Public Class GraficosVentasEmpleados
 
         Dim registrosBD As Integer = da.Update(dt)
 
-        Dim L2 As Integer = ConexionBD.GrabacionBD(A.Textos.Texto(5152) & emp1 & A.Textos.Texto(5213) & fechaInicio.ToShortDateString & A.Textos.Texto(5278) & fechaFin.ToShortDateString & A.Textos.Texto(5343))
+        Dim registrosFechas As Integer = ConexionBD.GrabacionBD(A.Textos.Texto(5152) & emp1 & A.Textos.Texto(5213) & fechaInicio.ToShortDateString & A.Textos.Texto(5278) & fechaFin.ToShortDateString & A.Textos.Texto(5343))
         Dim REG_TPVNet2 As Integer = ConexionBD.GrabacionBD(A.Textos.Texto(5346) & titulo & A.Textos.Texto(9617))
 
     End Sub
