@@ -520,7 +520,7 @@ Partial Public Class GraficosVentasEmpleados
                 ' OleDb binds parameters by position, so the "?" name is not used. Passing the
                 ' caption as a parameter keeps an apostrophe in a name from breaking the
                 ' statement.
-                CmdTitulo.Parameters.AddWithValue("?", CStr(titulo))
+                CmdTitulo.Parameters.AddWithValue("?", titulo)
                 CmdTitulo.Parameters.AddWithValue("?", CodigoUsuario)
                 CnxTitulo.Open()
                 CmdTitulo.ExecuteNonQuery()
