@@ -1,7 +1,7 @@
 Imports System.Globalization
 
 ''' <summary>
-''' Each job through its public call, as the host makes it, on databases the tests fill, in the
+''' Each chart through its public call, as the host makes it, on databases the tests fill, in the
 ''' shop's Spanish culture (month names, decimal comma, dd/MM/yyyy dates).
 ''' </summary>
 Public Class Trabajos
@@ -18,7 +18,7 @@ Public Class Trabajos
     End Function
 
     <Fact>
-    Public Sub J1_TodosLosEmpleadosUnMes()
+    Public Sub TodosLosEmpleadosUnMes()
         Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Clientes VALUES ('C1', 'Bar Pepe'), ('C2', 'Hotel Luna');
             INSERT INTO Operarios VALUES (1, 1), (2, 2);
@@ -40,7 +40,7 @@ Public Class Trabajos
     End Sub
 
     <Fact>
-    Public Sub J1_ConMigracionSumaElArchivoYSinListaCompletaDejaLasVentas()
+    Public Sub TodosLosEmpleadosConMigracionSumaElArchivoYSinListaCompletaDejaLasVentas()
         Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Clientes VALUES ('C1', 'Bar Pepe'), ('C2', 'Hotel Luna');
             INSERT INTO Operarios VALUES (1, 1);
@@ -57,7 +57,7 @@ Public Class Trabajos
     End Sub
 
     <Fact>
-    Public Sub J2_UnEmpleadoUnMes()
+    Public Sub UnEmpleadoUnMes()
         Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1), (7, '2026-04-05', '2020-01-01', 55, 1),
                 (8, '2026-03-05', '2020-01-01', 999, 1);
@@ -80,7 +80,7 @@ Public Class Trabajos
     End Sub
 
     <Fact>
-    Public Sub J2_UnEmpleadoUnAnyoSinListaCompleta()
+    Public Sub UnEmpleadoUnAnyoSinListaCompleta()
         Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1), (7, '2026-06-02', '2026-01-01', 5, 1),
                 (7, '2026-05-01', '2027-01-01', 77, 1);
@@ -95,7 +95,7 @@ Public Class Trabajos
     End Sub
 
     <Fact>
-    Public Sub J2_ConMigracionSumaVentasPant()
+    Public Sub UnEmpleadoConMigracionSumaVentasPant()
         Base.Crear(Base.Tienda, Configuracion & "INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1);")
         Base.Crear(Base.Pantalla, "INSERT INTO Empleado VALUES (7, '2026-03-06', '2020-01-01', 11, 1);")
 
@@ -106,7 +106,7 @@ Public Class Trabajos
     End Sub
 
     <Fact>
-    Public Sub J3_UnEmpleadoDosAnyos()
+    Public Sub UnEmpleadoDosAnyos()
         Base.Crear(Base.Tienda, Configuracion & "
             INSERT INTO Empleado VALUES (7, '2026-03-05', '2020-01-01', 100, 1), (7, '2025-03-07', '2020-01-01', 70, 1);
             INSERT INTO Liquidacion VALUES (7, '2025-03-11', 12, 5);
@@ -122,7 +122,7 @@ Public Class Trabajos
     End Sub
 
     <Fact>
-    Public Sub J4_TodosLosEmpleadosDosAnyosSeDetieneEnLosTextosOcultos()
+    Public Sub TodosLosEmpleadosDosAnyosSeDetieneEnLosTextosOcultos()
         ' The worker's exception ends the program, so the example makes the call in its own process.
         Base.Crear(Base.Tienda, Configuracion)
         Dim inicio As New ProcessStartInfo("mono", "Ejemplo.exe Barras 2026 3 --anyo2 2025") With {
